@@ -1,0 +1,60 @@
+Partial Class frmMain
+    Inherits System.Windows.Forms.Form
+
+
+    Friend WithEvents StatusStrip As System.Windows.Forms.StatusStrip
+    Friend WithEvents ToolStripStatusLabel1 As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents tsslReaderStatus As System.Windows.Forms.ToolStripStatusLabel
+    Friend WithEvents lblTagID As System.Windows.Forms.Label
+    Friend WithEvents tmrScanFlasher As System.Windows.Forms.Timer
+    Friend WithEvents lblCartId As System.Windows.Forms.Label
+    Friend WithEvents lblZone As System.Windows.Forms.Label
+    Friend WithEvents lblCartIdValue As System.Windows.Forms.Label
+    Friend WithEvents lblDate As System.Windows.Forms.Label
+    Friend WithEvents lblZoneValue As System.Windows.Forms.Label
+    Friend WithEvents lblTime As System.Windows.Forms.Label
+    Friend WithEvents picLogo As System.Windows.Forms.PictureBox
+    Friend WithEvents CheckInOutImageList As System.Windows.Forms.ImageList
+    Friend WithEvents btnCheckOutTools1 As Button
+    Friend WithEvents btnCheckInTools1 As Button
+    Friend WithEvents tcMain As TabControl
+    Friend WithEvents tpTemplate As TabPage
+    Friend WithEvents TabPage2 As TabPage
+    Friend WithEvents tmrClockUpdate As Timer
+    Friend WithEvents bwSplashy As System.ComponentModel.BackgroundWorker
+    Friend WithEvents pnlCheckInOut As Panel
+    Friend WithEvents btnSaveAll As Button
+    Friend WithEvents btnCancelCheckInOut As Button
+    Friend WithEvents Label1 As Label
+    Friend WithEvents txtRemarks As TextBox
+    Friend WithEvents lvCheckInOut As ListView
+    Friend WithEvents ColumnHeader1 As ColumnHeader
+    Friend WithEvents ColumnHeader3 As ColumnHeader
+    Friend WithEvents ColumnHeader5 As ColumnHeader
+    Friend WithEvents ColumnHeader6 As ColumnHeader
+    Friend WithEvents ColumnHeader8 As ColumnHeader
+    Friend WithEvents gbDetails As GroupBox
+    Friend WithEvents lblDescr As Label
+    Friend WithEvents btnSelectRemark As Button
+    Friend WithEvents llChangeWorkGroup As LinkLabel
+    Friend WithEvents btnSaveItem As Button
+    Friend WithEvents btnCancelDetails As Button
+    Friend WithEvents btnRestartReader As Button
+    Friend WithEvents ColumnHeader15 As ColumnHeader
+    Friend WithEvents lvTemplate As ListView
+    Friend WithEvents ColumnHeader9 As ColumnHeader
+    Friend WithEvents ColumnHeader10 As ColumnHeader
+    Friend WithEvents ColumnHeader14 As ColumnHeader
+    Friend WithEvents ColumnHeader16 As ColumnHeader
+    Friend WithEvents ColumnHeader18 As ColumnHeader
+    Friend WithEvents tmrLastID As Timer
+    Friend WithEvents tsslMessage As ToolStripStatusLabel
+    Friend WithEvents ToolStripDropDownButton1 As ToolStripDropDownButton
+    Friend WithEvents SettingsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ReportsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ExitToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents ActionsToolStripMenuItem As ToolStripMenuItem
+    Friend WithEvents SignInToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents SignOutToolStripMenuItem1 As ToolStripMenuItem
+    Friend WithEvents TagInitializationToolStripMenuItem As ToolStripMenuItem
+End Class
