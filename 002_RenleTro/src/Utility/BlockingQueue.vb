@@ -47,8 +47,8 @@ Public Class BlockingQueue(Of T)
     ''' These are manual-reset events, so one Set releases every waiter until Reset. Each waiter
     ''' therefore re-tests mCount in its loop.
     ''' </summary>
-    Protected mWaitEnqueue As Threading.ManualResetEvent
-    Protected mWaitDequeue As Threading.ManualResetEvent
+    Protected mWaitEnqueue As System.Threading.ManualResetEvent
+    Protected mWaitDequeue As System.Threading.ManualResetEvent
 
     ' Read-Only properties
     Public ReadOnly Property Count() As Integer
@@ -81,13 +81,13 @@ Public Class BlockingQueue(Of T)
     ''' This event is set when an item arrives in an empty queue and reset when the last item is
     ''' taken. It can be combined with other handles in WaitHandle.WaitAny.
     ''' </summary>
-    Public ReadOnly Property WaitDequeue() As Threading.WaitHandle
+    Public ReadOnly Property WaitDequeue() As System.Threading.WaitHandle
         Get
             Return mWaitDequeue
         End Get
     End Property
 
-    Public ReadOnly Property WaitEnqueue() As Threading.WaitHandle
+    Public ReadOnly Property WaitEnqueue() As System.Threading.WaitHandle
         Get
             Return mWaitEnqueue
         End Get
@@ -108,8 +108,8 @@ Public Class BlockingQueue(Of T)
         mHead = 0
         mTail = 0
         ' init. blocking mechanism
-        mWaitEnqueue = New Threading.ManualResetEvent(False)
-        mWaitDequeue = New Threading.ManualResetEvent(False)
+        mWaitEnqueue = New System.Threading.ManualResetEvent(False)
+        mWaitDequeue = New System.Threading.ManualResetEvent(False)
     End Sub
 
     ''' <summary>
@@ -402,9 +402,9 @@ Public Class BlockingQueue(Of T)
     ''' pass Threading.Timeout.Infinite in for millisecondsTimeout..</param>
     ''' <returns>True if the event was signaled or if the initial timeout was 
     ''' -1; false if the event wasn't signaled before the initial timeout.</returns>
-    Protected Function WaitOnManualResetEvent(ByVal mre As Threading.ManualResetEvent, ByRef millisecondsTimeout As Integer) As Boolean
+    Protected Function WaitOnManualResetEvent(ByVal mre As System.Threading.ManualResetEvent, ByRef millisecondsTimeout As Integer) As Boolean
         ' check for polling
-        If millisecondsTimeout <> Threading.Timeout.Infinite AndAlso millisecondsTimeout <= 0 Then
+        If millisecondsTimeout <> System.Threading.Timeout.Infinite AndAlso millisecondsTimeout <= 0 Then
             ' Only -1 waits forever. A timeout of 0, or a budget used up by earlier rounds, fails
             ' without waiting.
             Return False
@@ -417,7 +417,7 @@ Public Class BlockingQueue(Of T)
         If Not mre.WaitOne(millisecondsTimeout, False) Then Return False
 
         ' adjust timeout
-        If millisecondsTimeout <> Threading.Timeout.Infinite Then
+        If millisecondsTimeout <> System.Threading.Timeout.Infinite Then
             ' A tick is 100 ns, so dividing by 10000 gives milliseconds.
             millisecondsTimeout -= CInt((DateTime.Now.Ticks - now.Ticks) / 10000.0)
         End If
