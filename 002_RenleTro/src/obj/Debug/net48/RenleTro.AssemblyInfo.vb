@@ -15,7 +15,7 @@ Imports System.Reflection
 <Assembly: System.Reflection.AssemblyCompanyAttribute("RenleTro"),  _
  Assembly: System.Reflection.AssemblyConfigurationAttribute("Debug"),  _
  Assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0"),  _
- Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+1c36ccc673db97298f88519a5cc4c31626bacac0"),  _
+ Assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+6937b201d14275cda398d9a2c9caa032ee52e0da"),  _
  Assembly: System.Reflection.AssemblyProductAttribute("RenleTro"),  _
  Assembly: System.Reflection.AssemblyTitleAttribute("RenleTro"),  _
  Assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")> 

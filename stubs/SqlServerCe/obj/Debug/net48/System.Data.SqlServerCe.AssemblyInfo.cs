@@ -13,7 +13,7 @@ using System.Reflection;
 [assembly: System.Reflection.AssemblyCompanyAttribute("System.Data.SqlServerCe")]
 [assembly: System.Reflection.AssemblyConfigurationAttribute("Debug")]
 [assembly: System.Reflection.AssemblyFileVersionAttribute("1.0.0.0")]
-[assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+1c36ccc673db97298f88519a5cc4c31626bacac0")]
+[assembly: System.Reflection.AssemblyInformationalVersionAttribute("1.0.0+6937b201d14275cda398d9a2c9caa032ee52e0da")]
 [assembly: System.Reflection.AssemblyProductAttribute("System.Data.SqlServerCe")]
 [assembly: System.Reflection.AssemblyTitleAttribute("System.Data.SqlServerCe")]
 [assembly: System.Reflection.AssemblyVersionAttribute("1.0.0.0")]

@@ -1,0 +1,32 @@
+#!/usr/bin/env bash
+# The test command (README): builds every test project under tests/, starts what the tests need
+# (services.sh), and runs all the tests with NUnit's console runner under Mono and Xvfb. It ends
+# with a line "N passed, N failed" and exits non-zero when a test fails.
+set -uo pipefail
+cd "$(dirname "$0")/.."
+export MONO_IOMAP=all
+
+dlls=()
+for proj in tests/*/*.Tests.*proj; do
+    dotnet build "$proj" -nologo -v q -clp:ErrorsOnly || { echo "build failed: $proj"; exit 1; }
+    name=$(basename "${proj%.*}")
+    dlls+=("$(dirname "$proj")/bin/Debug/net48/$name.dll")
+done
+
+[ -x tests/services.sh ] && { tests/services.sh start || exit 1; }
+
+packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
+runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
+xvfb-run -a -s "-screen 0 1280x1024x24" \
+    mono "$runner" --inprocess --noheader --result=tests/TestResult.xml "${dlls[@]}"
+status=$?
+
+python3 - <<'PY'
+import xml.etree.ElementTree as ET
+try:
+    run = ET.parse('tests/TestResult.xml').getroot()
+    print(f"{run.get('passed')} passed, {run.get('failed')} failed")
+except Exception as e:
+    print(f"0 passed, 1 failed  ({e})")
+PY
+exit $status
