@@ -3,6 +3,7 @@ Option Strict On
 
 Imports RenleTro
 Imports RenleTro.Logger
+Imports RenleTro.Logger.AppLogger
 
 ''' <summary>
 ''' Wraps one LLRPControl reader connection and re-raises its tag reads and state changes as this
@@ -106,8 +107,8 @@ Public Class SystemManager
     End Function
     Private mLicenseKey As String = Nothing
 
-    Private mreSystemManagerShutdown As New Threading.ManualResetEvent(False)
-    Private whSystemManagerShutdown As Threading.WaitHandle
+    Private mreSystemManagerShutdown As New System.Threading.ManualResetEvent(False)
+    Private whSystemManagerShutdown As System.Threading.WaitHandle
 
     ''' <summary>
     ''' Any existing control is shut down and replaced, so only one reader connection is held at a
@@ -282,7 +283,7 @@ Public Class SystemManager
                 ' = 2000 ms to the shutdown wait.
                 While mImpinj.IsRunning
                     c += 1
-                    Threading.Thread.Sleep(250)
+                    System.Threading.Thread.Sleep(250)
                     If c > 7 Then
                         Exit While
                     End If

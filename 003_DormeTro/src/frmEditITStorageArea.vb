@@ -1,5 +1,5 @@
 Imports RenleTro.Logger
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 
 Public Class frmEditITStorageArea
     Private ZoneRecToEdit As ZoneRecord

@@ -1,5 +1,5 @@
 Imports TorsaTiaReports
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Imports DevExpress.XtraEditors
 Imports System.Data.SqlServerCe
 Imports RenleTro.Logger

@@ -5,7 +5,7 @@ Imports System.Threading.Thread
 Imports RenleTro
 Imports RenleTro.Logger
 
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Imports System.Threading
 
 
@@ -19,7 +19,7 @@ Partial Public Class frmMain
             splash.Close()
             splash.Dispose()
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error bwSplashy_DoWork:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error bwSplashy_DoWork:  " & ex.Message)
         End Try
     End Sub
 
@@ -33,7 +33,7 @@ Partial Public Class frmMain
             Me.lblDate.Text = CurrentTime.ToString("MMM dd, yyyy")
             Me.lblTime.Text = CurrentTime.ToString("h:mm:ss tt")
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error UpdaetDateAndTime:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error UpdaetDateAndTime:  " & ex.Message)
         End Try
     End Sub
 
@@ -53,7 +53,7 @@ Partial Public Class frmMain
                 LoadWorkGroupRecords(tcMain.SelectedTab.Name)
             End If
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error tcMain_SelectedIndexChanged:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error tcMain_SelectedIndexChanged:  " & ex.Message)
             MsgBox(SystemManager.getFullErrorMessage(ex))
         End Try
     End Sub
@@ -106,7 +106,7 @@ Partial Public Class frmMain
             Else
                 ' The begin date is passed as a short date string, so its format follows the
                 ' current culture.
-                FMAR = TorsaTiaCoreService.ActivityRecord.GetActivityInZone(WorkGroup, CurrentZone, Configuration.BeginDate.ToShortDateString)
+                FMAR = TorsaTiaCoreService.ActivityRecord.GetActivityInZone(WorkGroup, CurrentZone, App.Configuration.BeginDate.ToShortDateString)
                 ' Groups are cleared so that a single work group shows a flat list.
                 LV.Groups.Clear()
                 ' A Nothing result leaves the list empty instead of failing.
@@ -123,7 +123,7 @@ Partial Public Class frmMain
             LV.Name = "LV" & WorkGroup
             WorkTab.Controls.Add(LV)
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error LoadWorkGroupRecords:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error LoadWorkGroupRecords:  " & ex.Message)
             MsgBox(SystemManager.getFullErrorMessage(ex))
         End Try
     End Sub
@@ -160,7 +160,7 @@ Partial Public Class frmMain
             lvItem.Tag = FMAR
             Return lvItem
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error creating listviewitem:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error creating listviewitem:  " & ex.Message)
         End Try
         Return Nothing
     End Function
@@ -200,7 +200,7 @@ Partial Public Class frmMain
             ' The row just added is the last one, so the newest scan becomes the selection.
             Me.lvCheckInOut.Items(Me.lvCheckInOut.Items.Count - 1).Selected = True
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error AddRecordToCheckInOutListView:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error AddRecordToCheckInOutListView:  " & ex.Message)
             MsgBox("Error adding item to list:  " & ex.Message)
         End Try
     End Sub
@@ -213,13 +213,13 @@ Partial Public Class frmMain
                 EnableDetails()
             End If
             ' The configuration is written on every lock and every unlock.
-            Configuration.Write()
+            App.Configuration.Write()
             Me.lvCheckInOut.Enabled = Not Lock
             Me.btnCancelCheckInOut.Enabled = Not Lock
             Me.btnSaveAll.Enabled = Not Lock
             Me.lblZoneValue.Enabled = Not Lock
         Catch ex As Exception
-            Logger.AppLogger.LogMsgUncond(LogLevel.ERR, "Error in LockSystem:  " & ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.ERR, "Error in LockSystem:  " & ex.Message)
         End Try
     End Sub
 
@@ -296,7 +296,7 @@ Partial Public Class frmMain
             If strPCWO = "All Checked Out Devices" Then
                 FMARSet = ActivityRecord.GetActivityAllWorkGroups(CurrentZone)
             Else
-                FMARSet = ActivityRecord.GetActivityInZone(strPCWO, CurrentZone, Configuration.BeginDate.ToShortDateString)
+                FMARSet = ActivityRecord.GetActivityInZone(strPCWO, CurrentZone, App.Configuration.BeginDate.ToShortDateString)
             End If
 
             SetCheckInOutPanel()
@@ -379,8 +379,8 @@ Partial Public Class frmMain
                             frmSetup.tpActivation.Focus()
                             ' ErrorMess holds the validation code. It is saved as the activation
                             ' key before the setup dialog opens.
-                            Configuration.ActivationKey = ErrorMess
-                            Configuration.Write()
+                            App.Configuration.ActivationKey = ErrorMess
+                            App.Configuration.Write()
                             frmSetup.ShowActivationPage = True
                             frmSetup.ShowDialog()
                         End Using

@@ -7,7 +7,7 @@ Imports System.Data.SqlServerCe
 Imports DevExpress.XtraReports.UI
 Imports System.Drawing.Printing
 Imports DevExpress.XtraPrinting
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Imports RenleTro
 Imports RenleTro.Logger
 Imports NAudio

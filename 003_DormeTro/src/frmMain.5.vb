@@ -14,7 +14,6 @@ Imports System.ComponentModel
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Property SysMgr As SystemManager
 
     'Represents any current PCWO Code that is set when Checking Out or Manually Checking-In items
 
@@ -385,7 +384,7 @@ Partial Public Class frmMain
             For Each rItem As ListViewItem In lvCheckInOut.Items
                 ' This compares against the label text untrimmed, while btnSaveAll trims it. Only
                 ' the first matching row is used.
-                If CType(rItem.Tag, ActivityRecord).TagID() = lblTagID.Text Then
+                If CType(rItem.Tag, ActivityRecord).TagID = lblTagID.Text Then
                     LVI = rItem
                     foundItem = True
                     Exit For
@@ -485,7 +484,7 @@ Partial Public Class frmMain
             ' the loop from going past the end, and it also means only the first row with this tag
             ' is removed.
             For cIdx As Integer = 0 To lvCheckInOut.Items.Count - 1
-                If CType(lvCheckInOut.Items(cIdx).Tag, ActivityRecord).TagID() = pTagID Then
+                If CType(lvCheckInOut.Items(cIdx).Tag, ActivityRecord).TagID = pTagID Then
                     lvCheckInOut.Items(cIdx).Remove()
                     Exit For
                 End If

@@ -3,13 +3,12 @@ Imports RenleTro
 Imports RenleTro.RFID
 Imports System.Threading
 Imports RenleTro.Logger
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Imports System.Runtime.Serialization.Formatters
 
 Partial Public Class frmMain
     Inherits System.Windows.Forms.Form
 
-    Private Property SysMgr As SystemManager
 
     Private Sub TagInitializationToolStripMenuItem_Click(sender As Object, e As EventArgs) Handles TagInitializationToolStripMenuItem.Click
         Dim frmEditType As frmEditAsset
@@ -24,7 +23,7 @@ Partial Public Class frmMain
                 '--- Form is displayed in the bottom-left of the parent form
                 frmEditType.Left = Left
                 frmEditType.Top = Top + (Height - frmEditType.Height)
-                If frmEditType.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If frmEditType.ShowDialog = System.Windows.Forms.DialogResult.OK Then
                     frmEditType.Close()
 
                 End If

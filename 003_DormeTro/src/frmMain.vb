@@ -4,7 +4,7 @@ Imports System.ComponentModel
 Imports DormeTro.SystemManager
 
 Imports DevExpress.XtraEditors.Controls
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Imports System.ComponentModel.Design
 Imports NAudio.Wave
 Imports DevExpress.XtraReports.Design

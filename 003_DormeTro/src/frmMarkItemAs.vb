@@ -7,7 +7,7 @@ Imports RenleTro.RFID
 Imports RenleTro
 Imports RenleTro.Logger
 Imports System.Threading.Thread
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 
 Public Class frmMarkItemAs
     Private lvwColumnSorter As ListViewColumnSorter

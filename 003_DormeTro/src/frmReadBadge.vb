@@ -255,7 +255,7 @@ Public Class frmReadBadge
             Close()
 
         Catch ex As Exception
-            MsgBox(getFullErrorMessage(ex))
+            MsgBox(SystemManager.getFullErrorMessage(ex))
             AppLogger.LogMsgUncond(LogLevel.Error, "Error in btnOK_Click:  " + ex.Message)
         End Try
     End Sub

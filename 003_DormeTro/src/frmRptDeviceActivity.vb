@@ -1,6 +1,6 @@
 Imports DevExpress.XtraReports.UI
 Imports RenleTro.Logger
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 
 Public Class frmRptDeviceActivity
 

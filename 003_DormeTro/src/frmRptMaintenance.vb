@@ -1,4 +1,4 @@
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 
 Public Class frmRptMaintenance
     Private Sub frmRptMaintenance_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load

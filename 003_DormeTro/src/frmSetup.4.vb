@@ -4,7 +4,7 @@ Imports System.Data.SqlClient
 
 Imports RenleTro.Logger
 Imports RenleTro.RFID
-Imports TorsaTiaCoreService
+Imports DormeTro.TorsaTiaCoreService
 Partial Public Class frmSetup
     Inherits System.Windows.Forms.Form
 
