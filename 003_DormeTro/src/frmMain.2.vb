@@ -256,6 +256,7 @@ Partial Public Class frmMain
 
             'Add the all items tab page
             tcMain.TabPages.Add("All Checked Out Devices", "All Checked Out Devices")
+            tcMain.Visible = True
 
             'Get the work orders
             If ToolRecord.GetPCWOs(Globals.CurrentZone, AllPCWOs) Then

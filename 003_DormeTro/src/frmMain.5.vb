@@ -346,6 +346,26 @@ Partial Public Class frmMain
         EnableDetails()
     End Sub
 
+    ''' <summary>
+    ''' Shows the transaction panel for the current state. For a check-out, the tools based in the
+    ''' current zone that are not checked out are offered in cbToolIDs; only the IDs ticked there are
+    ''' checked out when their tags are read.
+    ''' </summary>
+    Private Sub SetCheckInOutPanel()
+        lvCheckInOut.Items.Clear()
+        cbToolIDs.Properties.Items.Clear()
+        cbToolIDs.EditValue = ""
+        If CurrentState = AppState.CheckOut Then
+            For Each id As String In (From tool In ToolRecord.GetToolsByLocation(CurrentZone)
+                                      Where tool.Tool_Status <> ToolRecord.ToolStatus.CheckedOut Select tool.ToolId).Distinct()
+                cbToolIDs.Properties.Items.Add(id)
+            Next
+        End If
+        cbToolIDs.Visible = (CurrentState = AppState.CheckOut)
+        pnlCheckInOut.Visible = True
+        pnlCheckInOut.BringToFront()
+    End Sub
+
     Private Sub btnCancelCheckInOut_Click(sender As System.Object, e As System.EventArgs) Handles btnCancelCheckInOut.Click
         Try
             btnCheckOutTools1.Enabled = True
