@@ -11,6 +11,7 @@ namespace RenleTro.RFID.ThingMagic
         Baud_57600 = 57600,
         Baud_115200 = 115200,
         Baud_230400 = 230400,
-        Baud_460800 = 460800
+        Baud_460800 = 460800,
+        BAUD_9600 = Baud_9600, BAUD_230400 = Baud_230400
     }
 }

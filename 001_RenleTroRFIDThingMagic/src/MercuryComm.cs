@@ -855,7 +855,7 @@ namespace RenleTro.RFID.ThingMagic
                                          byte[] Data)
         {
             bool bRes = false;
-            var Cmd = new MercuryCmdFrame(MercuryCommand.WriteFlashSector);
+            var Cmd = new MercuryCmdFrame(MercuryCommand.ModifyFlashSector);
             MercuryRspFrame Rsp = null;
     
             if(Sector != FlashMemorySector.Application && Sector != FlashMemorySector.UserMemory)
@@ -863,7 +863,14 @@ namespace RenleTro.RFID.ThingMagic
                 throw new ArgumentException("Sector is Read Only", "Sector");
             }
     
-            // Not Implemented
+            // Same layout as WriteFlashSector
+            var TxBuf = new ByteWriter(false);
+            TxBuf.Write(Password);
+            TxBuf.Write(StartAddress);
+            TxBuf.Write((byte)Sector);
+            TxBuf.Write(Data);
+            Cmd.SetData(TxBuf.Data);
+
             if(TxCmdRxRsp(Cmd, ref Rsp))
             {
                 bRes = Rsp.Status == 0;

@@ -150,8 +150,8 @@ Public Class frmRptCurrentInventory
 
             ' Only the checked-out report rebinds these two columns to the time stamp and name and
             ' renames their headers. The other reports keep the layout's own bindings.
-            rptCurrent.XrLabel5.DataBindings("Text").Assign(rptCurrent.dsReports1, "Tool_ToolStat.TimeStamp")
-            rptCurrent.XrLabel6.DataBindings("Text").Assign(rptCurrent.dsReports1, "Tool_ToolStat.Name")
+            rptCurrent.XrLabel5.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.TimeStamp")
+            rptCurrent.XrLabel6.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.Name")
             rptCurrent.XrLabel6.DataBindings("Text").FormatString = ""
 
             If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then

@@ -15,7 +15,7 @@ Partial Public Class frmSetup
 
 #Region "RFIDProperties"
 
-    Private WithEvents RFIDMgr As RenleTro.RFID.Impinj.SystemManager
+    Private WithEvents RFIDMgr As SystemManager
 
 #End Region
 

@@ -251,6 +251,7 @@ Public Class FTDIUSBPort
             mPollThread.Abort()
         End If
         FTDI.Close(mftHandle)
+        mftHandle = IntPtr.Zero
     End Sub
 
     ''' <summary>

@@ -25,7 +25,7 @@ Namespace Windows.Forms
     ''' </summary>
     Public Shared ReadOnly InvalidBackColor As Color = Color.LightPink
 
-    Public Sub AddNotBlank(ByVal Ctrl As Control, ByVal InitValue As String)
+    Public Sub AddNotBlank(ByVal Ctrl As Control, Optional ByVal InitValue As String = "")
       ' -1 leaves the control's MaxLength unchanged.
       Add(New NotBlankValidationControlInfo(Me, Ctrl, -1), InitValue)
     End Sub
