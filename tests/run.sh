@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # The test command (README): builds every test project under tests/, starts what the tests need
-# (services.sh), and runs all the tests with NUnit's console runner under Mono and Xvfb. It ends
+# (stubs/services.sh), and runs all the tests with NUnit's console runner under Mono and Xvfb. It ends
 # with a line "N passed, N failed" and exits non-zero when a test fails.
 set -uo pipefail
 cd "$(dirname "$0")/.."
@@ -13,12 +13,16 @@ for proj in tests/*/*.Tests.*proj; do
     dlls+=("$(dirname "$proj")/bin/Debug/net48/$name.dll")
 done
 
-[ -x tests/services.sh ] && { tests/services.sh start || exit 1; }
+stubs/services.sh start || exit 1
+
+# Mono cannot open a pseudo-terminal as a serial port without this shim (tests/RenleTro.Tests/ptyshim.c).
+shim="$PWD/tests/RenleTro.Tests/bin/ptyshim.so"
+mkdir -p "$(dirname "$shim")" && cc -shared -fPIC -O2 -o "$shim" tests/RenleTro.Tests/ptyshim.c -ldl || { echo "build failed: ptyshim"; exit 1; }
 
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
 xvfb-run -a -s "-screen 0 1280x1024x24" \
-    mono "$runner" --inprocess --noheader --result=tests/TestResult.xml "${dlls[@]}"
+    env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result=tests/TestResult.xml "${dlls[@]}"
 status=$?
 
 python3 - <<'PY'

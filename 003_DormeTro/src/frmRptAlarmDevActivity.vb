@@ -1,4 +1,3 @@
-Imports DevExpress.XtraReports.UI
 Imports RenleTro.Logger
 Imports DormeTro.TorsaTiaCoreService
 

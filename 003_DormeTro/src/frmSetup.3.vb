@@ -219,7 +219,7 @@ Partial Public Class frmSetup
             If rbBarCode.Checked = True Then App.Configuration.EmployeeIDType = "BARCODE"
             If rbOCR.Checked = True Then App.Configuration.EmployeeIDType = "OCR"
 
-            App.Configuration.VolumeSlider = CInt(volSlide.Volume)
+            App.Configuration.VolumeSlider = volSlide.Volume
             App.Configuration.DemoMode = chkDemoMode.Checked
             App.Configuration.FullScreen = chkFullScreen.Checked
 #End Region

@@ -29,11 +29,10 @@ namespace DevExpress.Utils
 
 namespace DevExpress.XtraEditors.Controls
 {
-    public enum ButtonPredefines { Glyph, Close, Right, Left, Up, Down, OK, Plus, Minus, Combo, DropDown, Ellipsis, Delete, Search, Clear }
+    public enum ButtonPredefines { Combo, DropDown, Ellipsis }
 
     public class EditorButton
     {
-        public EditorButton() : this(ButtonPredefines.Ellipsis) { }
         public EditorButton(ButtonPredefines kind) { Kind = kind; }
         public ButtonPredefines Kind { get; set; }
     }
@@ -46,29 +45,21 @@ namespace DevExpress.XtraEditors.Controls
             foreach (var b in buttons) Add(b);
         }
         protected override void InsertItem(int index, EditorButton item) { base.InsertItem(index, item); Changed?.Invoke(this, EventArgs.Empty); }
-        protected override void ClearItems() { base.ClearItems(); Changed?.Invoke(this, EventArgs.Empty); }
     }
 
     public class CheckedListBoxItem
     {
-        public CheckedListBoxItem(object value, string description, CheckState checkState)
-        {
-            Value = value; Description = description; CheckState = checkState;
-        }
+        public CheckedListBoxItem(object value) { Value = value; }
         public object Value { get; set; }
-        public string Description { get; set; }
         public CheckState CheckState { get; set; }
-        public override string ToString() { return Description ?? Convert.ToString(Value); }
+        public override string ToString() { return Convert.ToString(Value); }
     }
 
     public class CheckedListBoxItemCollection : Collection<CheckedListBoxItem>
     {
-        public int Add(object value) { return Add(value, null, CheckState.Unchecked); }
-        public int Add(object value, bool isChecked) { return Add(value, null, isChecked ? CheckState.Checked : CheckState.Unchecked); }
-        public int Add(object value, string description) { return Add(value, description, CheckState.Unchecked); }
-        public int Add(object value, string description, CheckState checkState)
+        public int Add(object value)
         {
-            base.Add(new CheckedListBoxItem(value, description, checkState));
+            base.Add(new CheckedListBoxItem(value));
             return Count - 1;
         }
     }
@@ -89,7 +80,7 @@ namespace DevExpress.XtraEditors.Repository
         public string NullValuePrompt { get; set; } = "";
         public bool NullValuePromptShowForEmptyValue { get; set; }
         public bool SelectAllItemVisible { get; set; } = true;
-        public char SeparatorChar { get; set; } = ',';
+        internal const char SeparatorChar = ',';
 
         public void BeginInit() { IsLoading = true; }
         public void EndInit()
@@ -135,7 +126,7 @@ namespace DevExpress.XtraEditors
             {
                 if (Equals(editValue, value)) return;
                 editValue = value;
-                var wanted = Convert.ToString(value).Split(Properties.SeparatorChar).Select(t => t.Trim()).ToList();
+                var wanted = Convert.ToString(value).Split(RepositoryItemCheckedComboBoxEdit.SeparatorChar).Select(t => t.Trim()).ToList();
                 foreach (var item in Properties.Items)
                     item.CheckState = wanted.Contains(Convert.ToString(item.Value)) ? CheckState.Checked : CheckState.Unchecked;
                 ShowValue();
@@ -194,7 +185,7 @@ namespace DevExpress.XtraEditors
                 var states = Properties.Items.Select((it, i) => i + offset == e.Index ? e.NewValue
                     : offset == 1 && e.Index == 0 ? e.NewValue : list.GetItemCheckState(i + offset)).ToList();
                 for (int i = 0; i < states.Count; i++) Properties.Items[i].CheckState = states[i];
-                var sep = Properties.SeparatorChar + " ";
+                var sep = RepositoryItemCheckedComboBoxEdit.SeparatorChar + " ";
                 EditValue = string.Join(sep, Properties.Items.Where(it => it.CheckState == CheckState.Checked).Select(it => Convert.ToString(it.Value)));
             };
             var popup = new ToolStripDropDown { Padding = Padding.Empty };

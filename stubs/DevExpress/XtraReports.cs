@@ -3,8 +3,8 @@
 // label shows its Text or, through DataBindings("Text"), a column of the report's
 // DataSource/DataMember. ShowPreviewDialog opens a plain modal window with the title labels (the
 // unbound labels of the non-detail bands) and one line per data row holding the formatted values of
-// the detail band's bound labels. XtraReport.LastPreview keeps what the last preview showed, and
-// XtraReport.PreviewShown hands over the open window (e.g. so a test can read and close it).
+// the detail band's bound labels. XtraReport.LastPreview keeps what the last preview showed (for
+// tests; the window is an ordinary modal Form titled "Print Preview", found in Application.OpenForms).
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -104,13 +104,10 @@ namespace DevExpress.XtraReports.UI
         public object DataSource { get; set; }
         public string DataMember { get; set; } = "";
 
-        /// <summary>Raised with the preview window as sender once it is shown.</summary>
-        public static event EventHandler PreviewShown;
-
         /// <summary>What the last ShowPreviewDialog call showed.</summary>
         public static ReportPreview LastPreview { get; private set; }
 
-        public ReportPreview CreatePreview()
+        private ReportPreview CreatePreview()
         {
             var titles = Bands.Where(b => !(b is DetailBand)).SelectMany(b => b.Controls)
                 .Where(c => c.DataBindings["Text"] == null).Select(c => c.Text).ToList();
@@ -140,7 +137,6 @@ namespace DevExpress.XtraReports.UI
                     Text = string.Join(Environment.NewLine, lines.Where(l => l.Length > 0)) };
                 form.Controls.Add(list);
                 form.Controls.Add(head);
-                form.Shown += (s, e) => PreviewShown?.Invoke(form, EventArgs.Empty);
                 form.ShowDialog();
             }
         }

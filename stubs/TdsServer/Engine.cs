@@ -21,7 +21,7 @@ sealed class Settings
 
 sealed class Engine : IDisposable
 {
-    /// <summary>Declared columns per database (name in lower case → declaration), shared by all sessions.</summary>
+    /// <summary>Declared columns per database ("table.column" in lower case → declaration), shared by all sessions.</summary>
     static readonly ConcurrentDictionary<string, ConcurrentDictionary<string, DeclaredColumn>> Declared = new();
 
     readonly Settings cfg;
@@ -58,10 +58,13 @@ sealed class Engine : IDisposable
         declared = Declared.GetOrAdd(PgName(database), _ => Load());
     }
 
-    /// <summary>What a database needs once: schema dbo, case-insensitive text, @@IDENTITY, string "+", the declared-columns table.</summary>
+    /// <summary>
+    /// What a database needs once: schema dbo, case-insensitive text (citext), @@IDENTITY, string "+",
+    /// text = int compared as numbers, datetime with SQL Server's range, the declared-columns table.
+    /// </summary>
     void Setup()
     {
-        if (Scalar("SELECT to_regprocedure('tds.identity()') IS NOT NULL AND to_regclass('tds.columns') IS NOT NULL") is true) return;
+        if (Scalar("SELECT EXISTS (SELECT 1 FROM pg_proc p JOIN pg_namespace n ON n.oid = p.pronamespace WHERE n.nspname = 'tds' AND p.proname = 'ci_int_eq')") is true) return;
         using var tx = pg.BeginTransaction();
         foreach (var sql in new[]
         {
@@ -69,29 +72,48 @@ sealed class Engine : IDisposable
             "CREATE SCHEMA IF NOT EXISTS dbo",
             "CREATE SCHEMA IF NOT EXISTS tds",
             "CREATE EXTENSION IF NOT EXISTS citext SCHEMA public",
-            "CREATE TABLE IF NOT EXISTS tds.columns (name_lower text PRIMARY KEY, name text NOT NULL, type text NOT NULL, identity boolean NOT NULL, not_null boolean NOT NULL)",
+            "CREATE TABLE IF NOT EXISTS tds.columns (table_name text, name text, type text NOT NULL, identity boolean NOT NULL, not_null boolean NOT NULL, PRIMARY KEY (table_name, name))",
             "CREATE OR REPLACE FUNCTION tds.identity() RETURNS numeric LANGUAGE plpgsql AS $$ BEGIN RETURN lastval(); EXCEPTION WHEN object_not_in_prerequisite_state THEN RETURN NULL; END $$",
             "DO $$ BEGIN IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '+' AND oprleft = 'text'::regtype AND oprright = 'text'::regtype) " +
                 "THEN CREATE OPERATOR public.+ (LEFTARG = text, RIGHTARG = text, FUNCTION = textcat); END IF; END $$",
+            "DO $$ BEGIN IF to_regtype('tds.datetime') IS NULL " +
+                "THEN CREATE DOMAIN tds.datetime AS timestamp(3) CHECK (VALUE >= '1753-01-01' AND VALUE < '10000-01-01'); END IF; END $$",
+            "CREATE OR REPLACE FUNCTION tds.ci_int_eq(citext, integer) RETURNS boolean LANGUAGE sql IMMUTABLE AS 'SELECT $1::text::integer = $2'",
+            "DO $$ BEGIN IF NOT EXISTS (SELECT 1 FROM pg_operator WHERE oprname = '=' AND oprleft = 'citext'::regtype AND oprright = 'integer'::regtype) " +
+                "THEN CREATE OPERATOR public.= (LEFTARG = citext, RIGHTARG = integer, FUNCTION = tds.ci_int_eq); END IF; END $$",
         })
             new NpgsqlCommand(sql, pg, tx).ExecuteNonQuery();
         tx.Commit();
+        pg.ReloadTypes();         // citext may be new to this database
     }
 
     ConcurrentDictionary<string, DeclaredColumn> Load()
     {
         var map = new ConcurrentDictionary<string, DeclaredColumn>();
         if (Scalar("SELECT to_regclass('tds.columns') IS NOT NULL") is not true) return map;
-        using var r = new NpgsqlCommand("SELECT name_lower, name, type, identity, not_null FROM tds.columns", pg).ExecuteReader();
-        while (r.Read()) map[r.GetString(0)] = new DeclaredColumn(r.GetString(1), r.GetString(2), r.GetBoolean(3), r.GetBoolean(4));
+        using var r = new NpgsqlCommand("SELECT table_name, name, type, identity, not_null FROM tds.columns", pg).ExecuteReader();
+        while (r.Read()) Add(map, new DeclaredColumn(r.GetString(0), r.GetString(1), r.GetString(2), r.GetBoolean(3), r.GetBoolean(4)));
         return map;
+    }
+
+    static void Add(ConcurrentDictionary<string, DeclaredColumn> map, DeclaredColumn c)
+    {
+        string col = c.Name.ToLowerInvariant();
+        map[c.Table + "." + col] = c;
+        map.TryAdd(col, c);       // by column name alone: the first table that declared it
     }
 
     object Scalar(string sql) => new NpgsqlCommand(sql, pg).ExecuteScalar();
 
     public bool HasUserTables() => Convert.ToInt64(Scalar("SELECT count(*) FROM pg_tables WHERE schemaname IN ('dbo', 'public')")) > 0;
 
-    string DeclaredType(string name) => declared.TryGetValue(name.ToLowerInvariant(), out var d) ? d.Type : null;
+    /// <summary>A column's declaration: in the first of the statement's tables that has it, else in any table.</summary>
+    DeclaredColumn Lookup(IList<string> tables, string column)
+    {
+        column = column.ToLowerInvariant();
+        foreach (var t in tables) if (declared.TryGetValue(t + "." + column, out var d)) return d;
+        return declared.TryGetValue(column, out var any) ? any : null;
+    }
 
     public void Dispose() => pg?.Dispose();
 
@@ -107,7 +129,7 @@ sealed class Engine : IDisposable
             try { Statement(st, ps, w, inProc); }
             catch (SqlError e) { Fail(w, inProc, e); }
             catch (PostgresException e) { Fail(w, inProc, Map(e)); }
-            catch (NpgsqlException e) { Fail(w, inProc, new SqlError(10054, e.Message)); }
+            catch (Exception e) { Fail(w, inProc, new SqlError(50000, e.Message)); }
         }
     }
 
@@ -119,16 +141,19 @@ sealed class Engine : IDisposable
 
     public static SqlError Map(PostgresException e) => new(e.SqlState switch
     {
+        "23514" when e.DataTypeName != null => 242,
         "23505" => 2627, "23502" => 515, "23503" or "23514" => 547, "42P01" => 208, "42703" => 207,
         "42601" => 102, "42883" => 195, "22P02" => 245, "22007" or "22008" => 241, "22001" => 8152,
         "22003" => 8115, "22012" => 8134, "40P01" => 1205, "3D000" => 911, "42P04" => 1801, "42P07" => 2714,
         "55006" => 3702, _ => 50000,
-    }, e.MessageText + (e.Detail != null ? " " + e.Detail : ""));
+    }, e.SqlState == "23514" && e.DataTypeName != null
+        ? "The conversion of a varchar data type to a datetime data type resulted in an out-of-range value."
+        : e.MessageText + (e.Detail != null ? " " + e.Detail : ""));
 
     void Statement(List<Tok> st, IList<Param> ps, TokenWriter w, bool inProc)
     {
         byte done = inProc ? (byte)0xFF : (byte)0xFD;
-        var tr = TSql.Translate(st, ps?.Select(p => p.Name).ToList(), DeclaredType);
+        var tr = TSql.Translate(st, ps?.Select(p => p.Name).ToList(), Lookup);
         switch (tr.Verb)
         {
             case "SET":       // SET NOCOUNT ON|OFF is kept; other session options have nothing to do here
@@ -155,6 +180,9 @@ sealed class Engine : IDisposable
             Execute(tr, ps, w, done, cmd, typed: true);
         }
         if (tr.Created != null) Remember(tr.Created);
+        var names = st.Where(t => t.IsName).Select(t => t.Text).ToList();
+        if (tr.Verb is "CREATE" or "DROP" && names.Count > 2 && names[1].Equals("DATABASE", StringComparison.OrdinalIgnoreCase))
+            Declared.TryRemove(PgName(names[^1]), out _);     // a new database starts with no declarations
     }
 
     void Execute(Translation tr, IList<Param> ps, TokenWriter w, byte done, ushort curCmd, bool typed)
@@ -220,15 +248,17 @@ sealed class Engine : IDisposable
     OutColumn Describe(NpgsqlDataReader r, int i, Translation tr, List<object[]> rows)
     {
         string pgName = r.GetName(i);
-        declared.TryGetValue(pgName.ToLowerInvariant(), out var decl);
+        var decl = Lookup(tr.Tables, pgName);
         var c = new OutColumn
         {
-            Name = tr.Names.TryGetValue(pgName, out var written) ? written : decl?.Name ?? (pgName == "?column?" ? "" : pgName),
+            // An expression without alias has no name in SQL Server (PostgreSQL names it ?column? or after its function).
+            Name = tr.Names.TryGetValue(pgName, out var written) ? written
+                 : decl?.Name ?? (pgName == "?column?" || tr.Functions.Contains(pgName) ? "" : pgName),
             Nullable = decl == null || !decl.NotNull,
             Identity = decl?.Identity ?? false,
         };
         string pgType = r.GetDataTypeName(i);
-        string baseType = pgType.Split('(')[0].Replace("public.", "");
+        string baseType = System.Text.RegularExpressions.Regex.Replace(pgType, @"\([\d, ]*\)", "").Replace("public.", "");
         int? Arg(string t, int k) { var a = t.Split('(', ')', ','); return a.Length > k + 1 && int.TryParse(a[k + 1], out int v) ? v : null; }
         string dType = decl?.Type.Split('(')[0];
         var values = rows.Select(row => row[i]).Where(v => v is not DBNull).ToList();
@@ -280,14 +310,15 @@ sealed class Engine : IDisposable
     {
         foreach (var c in cols)
         {
-            using var cmd = new NpgsqlCommand("INSERT INTO tds.columns VALUES ($1, $2, $3, $4, $5) ON CONFLICT (name_lower) DO NOTHING", pg);
-            cmd.Parameters.Add(new NpgsqlParameter { Value = c.Name.ToLowerInvariant() });
+            using var cmd = new NpgsqlCommand("INSERT INTO tds.columns VALUES ($1, $2, $3, $4, $5) " +
+                "ON CONFLICT (table_name, name) DO UPDATE SET type = $3, identity = $4, not_null = $5", pg);
+            cmd.Parameters.Add(new NpgsqlParameter { Value = c.Table });
             cmd.Parameters.Add(new NpgsqlParameter { Value = c.Name });
             cmd.Parameters.Add(new NpgsqlParameter { Value = c.Type });
             cmd.Parameters.Add(new NpgsqlParameter { Value = c.Identity });
             cmd.Parameters.Add(new NpgsqlParameter { Value = c.NotNull });
             cmd.ExecuteNonQuery();
-            declared.TryAdd(c.Name.ToLowerInvariant(), c);
+            Add(declared, c);
         }
     }
 

@@ -42,7 +42,7 @@ if (cfg.InitDatabase != null && cfg.SchemaFile != null)
         engine.Run(File.ReadAllText(cfg.SchemaFile), null, w, false, () => false);
         if (w.HasError)
         {
-            Console.Error.WriteLine($"TdsServer: applying {cfg.SchemaFile} to {cfg.InitDatabase} failed");
+            Console.Error.WriteLine($"TdsServer: applying {cfg.SchemaFile} to {cfg.InitDatabase} failed: {string.Join("; ", w.Errors)}");
             return 1;
         }
         Console.Error.WriteLine($"TdsServer: applied {cfg.SchemaFile} to {cfg.InitDatabase}");

@@ -38,7 +38,7 @@ sealed class Connection
                 if (m.Type == Tds.Attention) { AckAttention(); continue; }
                 byte[] reply = Serve(m.Type, m.Status, m.Data);
                 if (Interlocked.Exchange(ref attention, 0) == 1) SendAttentionAck();
-                else { if (Environment.GetEnvironmentVariable("TDS_DEBUG") != null) Console.Error.WriteLine(Convert.ToHexString(reply)); io.Write(Tds.Reply, reply); }
+                else io.Write(Tds.Reply, reply);
             }
         }
         catch (Exception e) when (e is IOException or SocketException or ObjectDisposedException) { }

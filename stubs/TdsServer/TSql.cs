@@ -28,7 +28,7 @@ readonly record struct Tok(TK Kind, string Text)
 }
 
 /// <summary>A column a CREATE TABLE declared: its name as written and its SQL Server type.</summary>
-sealed record DeclaredColumn(string Name, string Type, bool Identity, bool NotNull);
+sealed record DeclaredColumn(string Table, string Name, string Type, bool Identity, bool NotNull);
 
 sealed class Translation
 {
@@ -36,6 +36,8 @@ sealed class Translation
     public string Verb = "";                      // first keyword, upper case
     public List<string> ParamOrder = new();       // parameter names in $1, $2 … order
     public List<DeclaredColumn> Created;          // set for CREATE TABLE
+    public List<string> Tables = new();           // tables the statement names (FROM, JOIN, INTO, UPDATE, TABLE)
+    public HashSet<string> Functions = new(StringComparer.OrdinalIgnoreCase);   // functions called in the select list
     public Dictionary<string, string> Names = new(StringComparer.OrdinalIgnoreCase); // result names as written
     public List<Tok> Tokens;
 }
@@ -242,7 +244,7 @@ static class TSql
             case "smallmoney": return "numeric(10,4)";
             case "float": return args != null && int.TryParse(args, out int p) && p <= 24 ? "real" : "double precision";
             case "real": return "real";
-            case "datetime": case "smalldatetime": return "timestamp(3)";
+            case "datetime": case "smalldatetime": return "tds.datetime";
             case "datetime2": return "timestamp";
             case "date": return "date";
             case "time": return "time";
@@ -255,8 +257,8 @@ static class TSql
         }
     }
 
-    /// <summary>Rewrites one statement. declaredType gives a column's SQL Server type by name (or null).</summary>
-    public static Translation Translate(List<Tok> toks, ICollection<string> paramNames, Func<string, string> declaredType)
+    /// <summary>Rewrites one statement. declared finds a column's declaration by the statement's tables and its name.</summary>
+    public static Translation Translate(List<Tok> toks, ICollection<string> paramNames, Func<IList<string>, string, DeclaredColumn> declared)
     {
         var tr = new Translation { Tokens = toks };
         var outp = new string[toks.Count];
@@ -287,6 +289,14 @@ static class TSql
         }
 
         tr.Verb = S(0).Kind == TK.Word ? S(0).Text.ToUpperInvariant() : "";
+        for (int k = 0; k + 1 < sig.Count; k++)
+            if (S(k).IsWord("FROM", "JOIN", "INTO", "UPDATE", "TABLE") && S(k + 1).IsName)
+            {
+                int n = k + 1;
+                while (S(n + 1).Is(".") && S(n + 2).IsName) n += 2;
+                tr.Tables.Add(S(n).Text.ToLowerInvariant());
+            }
+        string declaredType(string column) => declared(tr.Tables, column)?.Type;
         var pmap = new HashSet<string>(paramNames ?? Array.Empty<string>(), StringComparer.OrdinalIgnoreCase);
 
         // Names as the statement writes them (aliases first), for the result's column names.
@@ -300,6 +310,7 @@ static class TSql
                 if (S(k).Is("(")) d++;
                 else if (S(k).Is(")")) d--;
                 else if (d == 0 && S(k).IsWord("FROM", "INTO", "WHERE", "UNION")) break;
+                else if (S(k).IsName && S(k + 1).Is("(")) tr.Functions.Add(S(k).Text);
                 else if (S(k).IsName) tr.Names.TryAdd(S(k).Text, S(k).Text);
             }
 
@@ -309,7 +320,7 @@ static class TSql
             int i = sig[k];
             if (t.Kind == TK.Var)
             {
-                if (t.Text.Equals("@@IDENTITY", StringComparison.OrdinalIgnoreCase)) outp[i] = "tds.identity()";
+                if (t.Text.Equals("@@IDENTITY", StringComparison.OrdinalIgnoreCase)) { outp[i] = "tds.identity()"; tr.Functions.Add("identity"); }
                 else if (t.Text.StartsWith("@@")) throw new SqlError(137, $"Must declare the scalar variable \"{t.Text}\".");
                 else if (pmap.Contains(t.Text))
                 {
@@ -328,6 +339,7 @@ static class TSql
                 if ((u == "GETDATE" || u == "SCOPE_IDENTITY") && call && S(k + 2).Is(")"))
                 {
                     outp[i] = u == "GETDATE" ? "LOCALTIMESTAMP(3)" : "tds.identity()";
+                    tr.Functions.Add(u == "GETDATE" ? "localtimestamp" : "identity");
                     outp[sig[k + 1]] = outp[sig[k + 2]] = "";
                 }
                 else if (u == "ISNULL" && call) outp[i] = "COALESCE";
@@ -429,8 +441,8 @@ static class TSql
                         }
                         if ((S(j).IsWord("NOT") && S(j + 1).IsWord("NULL")) || S(j).IsWord("PRIMARY")) notNull = true;
                     }
-                    string declared = type.ToLowerInvariant() + (args == null ? "" : "(" + args.ToLowerInvariant() + ")");
-                    tr.Created.Add(new DeclaredColumn(name, declared, identity, notNull));
+                    string typeText = type.ToLowerInvariant() + (args == null ? "" : "(" + args.ToLowerInvariant() + ")");
+                    tr.Created.Add(new DeclaredColumn(tr.Tables[0], name, typeText, identity, notNull));
                 }
                 for (int j = from; j < end; j++)
                 {

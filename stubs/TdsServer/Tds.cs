@@ -88,7 +88,8 @@ sealed class TokenWriter
 {
     public readonly MemoryStream Buf = new();
     int lastDone = -1;
-    public bool HasError;
+    public bool HasError => Errors.Count > 0;
+    public readonly List<string> Errors = new();
 
     public void B(byte v) => Buf.WriteByte(v);
     public void U16(int v) { Span<byte> b = stackalloc byte[2]; BinaryPrimitives.WriteUInt16LittleEndian(b, (ushort)v); Buf.Write(b); }
@@ -125,7 +126,7 @@ sealed class TokenWriter
 
     public void Error(int number, string text, byte severity = 16)
     {
-        HasError = true;
+        Errors.Add($"{number}: {text}");
         Message(true, number, 1, severity, text.Length > 4000 ? text[..4000] : text);
     }
 
@@ -315,7 +316,10 @@ sealed class OutColumn
     public void WriteMeta(TokenWriter w)
     {
         w.I32(0);                                                     // UserType
-        w.U16((Nullable ? 0x01 : 0) | 0x08 | (Identity ? 0x10 : 0));  // flags
+        // SqlClient reads a NOT NULL int/bit/float/datetime column in its fixed-length form, so those
+        // always go out as nullable.
+        bool nullable = Nullable || Kind is K.Int or K.Bit or K.Float or K.DateTime;
+        w.U16((nullable ? 0x01 : 0) | 0x08 | (Identity ? 0x10 : 0));  // flags
         switch (Kind)
         {
             case K.Int: w.B(0x26); w.B((byte)Size); break;

@@ -5,15 +5,19 @@
  * (counting the bytes, which waveOutGetPosition reports), then marks it done and tells the owner
  * the way waveOutOpen asked: a callback function (NAudio's choice off the UI thread) or a window
  * message MM_WOM_DONE (NAudio's choice on a WinForms thread; posted to Mono's WinForms queue as
- * its X11 client message). No sound is made. Only the functions NAudio's WaveOut calls.
+ * its X11 client message, whose values travel as 32 bits, so device handles and the header copies
+ * a message points to live below 2 GB). No sound is made. Only the functions NAudio's WaveOut calls.
  * Built to libwinmm.so by winmm.targets; NAudio.dll.config maps winmm.dll to it for Mono.
  */
 #include <stdint.h>
-#include <stdlib.h>
 #include <string.h>
 #include <pthread.h>
 #include <time.h>
 #include <dlfcn.h>
+#include <sys/mman.h>
+#ifndef MAP_32BIT
+#define MAP_32BIT 0
+#endif
 
 typedef uint32_t MMRESULT;
 #define MMSYSERR_NOERROR      0
@@ -71,7 +75,7 @@ typedef struct device {
     uint32_t callbackType;
     uintptr_t callback, instance;
     uint32_t volume;
-    int paused, closing, notifying;
+    int paused, closing, notifying, running;
     WAVEHDR *head, *tail;               /* buffers written and not yet done */
     uint64_t bytesDone;                 /* bytes of the buffers played so far */
     struct timespec started;            /* when the head buffer began to play */
@@ -102,7 +106,19 @@ typedef struct {
 } XClientMessage;
 typedef union { int type; XClientMessage xclient; long pad[24]; } XEventAny;
 
+/* Memory below 2 GB, so that its address survives the trip through a client message. */
+static void *lowAlloc(size_t n)
+{
+    void *p = mmap(NULL, n, PROT_READ | PROT_WRITE, MAP_PRIVATE | MAP_ANONYMOUS | MAP_32BIT, -1, 0);
+    return p == MAP_FAILED ? NULL : p;
+}
+
+static int isLow(uintptr_t v) { return v < 0x80000000u; }
+
 static pthread_mutex_t xLock = PTHREAD_MUTEX_INITIALIZER;
+#define HEADER_COPIES 1024
+static WAVEHDR *headerCopies;           /* a ring; a message's copy is read as soon as it is handled */
+static unsigned nextCopy;
 static void *xDisplay;
 static unsigned long xPostAtom;
 static int (*pXSendEvent)(void *, unsigned long, int, long, XEventAny *);
@@ -129,7 +145,16 @@ static void postToWindow(uintptr_t hwnd, uint32_t msg, uintptr_t wParam, uintptr
 {
     XEventAny ev;
     pthread_mutex_lock(&xLock);
-    if (xInit()) {
+    if (lParam && !isLow(lParam)) {
+        if (!headerCopies) headerCopies = lowAlloc(HEADER_COPIES * sizeof(WAVEHDR));
+        if (headerCopies && isLow((uintptr_t)headerCopies)) {
+            WAVEHDR *c = &headerCopies[nextCopy++ % HEADER_COPIES];
+            *c = *(WAVEHDR *)lParam;
+            lParam = (uintptr_t)c;
+        } else lParam = 0;
+    }
+    if (!isLow(wParam)) wParam = 0;
+    if ((lParam || msg != MM_WOM_DONE) && xInit()) {
         memset(&ev, 0, sizeof ev);
         ev.xclient.type = 33; /* ClientMessage */
         ev.xclient.window = hwnd;
@@ -189,15 +214,23 @@ static WAVEHDR *popHead(device *d)
     return h;
 }
 
-/* The device's playing thread: each buffer in turn lasts its duration, then is done. */
+static void freeDevice(device *d)
+{
+    pthread_cond_destroy(&d->wake);
+    pthread_mutex_destroy(&d->lock);
+    munmap(d, sizeof *d);
+}
+
+/* The device's playing thread, running while buffers are queued (a thread left waiting would keep
+   Mono from exiting once it has called back): each buffer lasts its duration, then is done. */
 static void *player(void *arg)
 {
     device *d = arg;
     pthread_mutex_lock(&d->lock);
-    while (!d->closing) {
-        if (!d->head || d->paused) { pthread_cond_wait(&d->wake, &d->lock); continue; }
+    while (!d->closing && d->head) {
         WAVEHDR *h = d->head;
         uint64_t elapsed = headElapsed(d), total = durationNs(d, h);
+        if (d->paused) { pthread_cond_wait(&d->wake, &d->lock); continue; }
         if (elapsed < total) {
             struct timespec until;
             clock_gettime(CLOCK_MONOTONIC, &until);
@@ -217,10 +250,10 @@ static void *player(void *arg)
         d->notifying = 0;
         pthread_cond_broadcast(&d->wake);
     }
+    d->running = 0;
+    int closed = d->closing;
     pthread_mutex_unlock(&d->lock);
-    pthread_cond_destroy(&d->wake);
-    pthread_mutex_destroy(&d->lock);
-    free(d);
+    if (closed) freeDevice(d);
     return NULL;
 }
 
@@ -235,7 +268,7 @@ MMRESULT waveOutOpen(void **phwo, uintptr_t uDeviceID, const WAVEFORMATEX *pwfx,
     if (fdwOpen & WAVE_FORMAT_QUERY) return MMSYSERR_NOERROR;
     if (!phwo) return MMSYSERR_INVALPARAM;
 
-    device *d = calloc(1, sizeof *d);
+    device *d = lowAlloc(sizeof *d);   /* zeroed */
     if (!d) return MMSYSERR_NOMEM;
     d->fmt = *pwfx;
     d->callbackType = type;
@@ -248,10 +281,6 @@ MMRESULT waveOutOpen(void **phwo, uintptr_t uDeviceID, const WAVEFORMATEX *pwfx,
     pthread_condattr_setclock(&ca, CLOCK_MONOTONIC);
     pthread_cond_init(&d->wake, &ca);
     pthread_condattr_destroy(&ca);
-
-    pthread_t t;
-    if (pthread_create(&t, NULL, player, d) != 0) { free(d); return MMSYSERR_NOMEM; }
-    pthread_detach(t);
     pthread_mutex_lock(&devicesLock);
     d->next = devices;
     devices = d;
@@ -276,9 +305,11 @@ MMRESULT waveOutClose(void *hwo)
     pthread_mutex_unlock(&d->lock);
     notify(d, MM_WOM_CLOSE, NULL);
     pthread_mutex_lock(&d->lock);
-    d->closing = 1;   /* the playing thread ends and frees the device */
+    int running = d->running;
+    d->closing = 1;   /* a playing thread still running ends and frees the device */
     pthread_cond_signal(&d->wake);
     pthread_mutex_unlock(&d->lock);
+    if (!running) freeDevice(d);
     return MMSYSERR_NOERROR;
 }
 
@@ -314,9 +345,15 @@ MMRESULT waveOutWrite(void *hwo, WAVEHDR *h, uint32_t cbwh)
     h->lpNext = NULL;
     if (d->tail) d->tail->lpNext = h; else { d->head = h; startHead(d, 0); }
     d->tail = h;
+    MMRESULT r = MMSYSERR_NOERROR;
+    if (!d->running) {
+        pthread_t t;
+        if (pthread_create(&t, NULL, player, d) == 0) { pthread_detach(t); d->running = 1; }
+        else { d->head = d->tail = NULL; h->dwFlags &= ~WHDR_INQUEUE; r = MMSYSERR_NOMEM; }
+    }
     pthread_cond_signal(&d->wake);
     pthread_mutex_unlock(&d->lock);
-    return MMSYSERR_NOERROR;
+    return r;
 }
 
 MMRESULT waveOutPause(void *hwo)

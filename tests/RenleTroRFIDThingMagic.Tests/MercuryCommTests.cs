@@ -23,19 +23,18 @@ namespace RenleTro.RFID.ThingMagic.Tests
             public readonly int Port;
             public readonly string Pty, FieldFile;
 
-            public StandIn(string field)
+            public StandIn(string field, bool serial = false)
             {
                 FieldFile = Path.GetTempFileName();
                 File.WriteAllText(FieldFile, field);
                 Pty = FieldFile + ".tty";
                 string exe = Path.Combine(TestContext.CurrentContext.TestDirectory, "MercuryReader.exe");
-                Process = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" \"{1}\" --port 0 --pty \"{2}\"", exe, FieldFile, Pty))
+                Process = Process.Start(new ProcessStartInfo("mono", string.Format("\"{0}\" \"{1}\" --port 0{2}", exe, FieldFile, serial ? " --pty " + Pty : ""))
                 {
                     UseShellExecute = false, RedirectStandardOutput = true
                 });
                 string line = Process.StandardOutput.ReadLine();
                 Port = int.Parse(line.Split(':')[2].Split(',')[0]);
-                for (int i = 0; i < 100 && !File.Exists(Pty); i++) System.Threading.Thread.Sleep(20);
             }
 
             public MercuryComm Connect()
@@ -78,10 +77,17 @@ namespace RenleTro.RFID.ThingMagic.Tests
         [TestCase(false), TestCase(true)]
         public void ConnectReadsReaderVersion(bool serial)
         {
-            using (var rdr = new StandIn(Field))
+            using (var rdr = new StandIn(Field, serial))
             using (var mc = new MercuryComm())
             {
-                if (serial) mc.Connect(rdr.Pty, 9600); else mc.ConnectEthernet("127.0.0.1", rdr.Port);
+                if (serial)
+                {
+                    using (var port = new System.IO.Ports.SerialPort(rdr.Pty))
+                        try { port.Open(); }
+                        catch (IOException ex) { Assert.Ignore("Mono cannot open a pty here ({0}); tests/run.sh preloads tests/RenleTro.Tests/ptyshim.c", ex.Message); }
+                    mc.Connect(rdr.Pty, 9600);
+                }
+                else mc.ConnectEthernet("127.0.0.1", rdr.Port);
 
                 Assert.That(mc.IsConnected, Is.True);
                 Assert.That(mc.BootLoaderVersion, Is.EqualTo("0A.00.00.02"));
@@ -153,7 +159,7 @@ namespace RenleTro.RFID.ThingMagic.Tests
 
                 // The reader stops answering (process suspended): the command times out and the link counts as down.
                 byte temperature = 0;
-                Process.Start("kill", "-STOP " + rdr.Process.Id).WaitForExit();
+                Process.Start(new ProcessStartInfo("kill", "-STOP " + rdr.Process.Id) { UseShellExecute = false }).WaitForExit();
                 Assert.That(mc.GetCurrentTemperature(ref temperature), Is.False);
                 Assert.That(mc.IsConnected, Is.False);
                 Assert.That(mc.LastStatusCode, Is.EqualTo(0xFFFF));
