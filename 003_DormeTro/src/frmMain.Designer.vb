@@ -393,7 +393,7 @@ Partial Class frmMain
         Me.tcMain.Multiline = True
         Me.tcMain.Name = "tcMain"
         Me.tcMain.SelectedIndex = 0
-        Me.tcMain.Size = New System.Drawing.Size(1080, 716)
+        Me.tcMain.Size = New System.Drawing.Size(1080, 409)
         Me.tcMain.TabIndex = 32
         Me.tcMain.Visible = False
         '
