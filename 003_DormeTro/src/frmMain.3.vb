@@ -42,9 +42,7 @@ Partial Public Class frmMain
             If tcMain.SelectedTab Is Nothing = False Then
                 'Get the new PCWO that was selected
                 If tcMain.SelectedTab.Text.StartsWith("Wrk Ordr:") Then
-                    ' "Wrk Ordr:" is 9 characters, so this keeps everything after it, including
-                    ' any space that follows the colon.
-                    CurrentPCWO = tcMain.SelectedTab.Text.Substring(9)
+                    CurrentPCWO = tcMain.SelectedTab.Text.Substring(9).Trim
                 Else
                     ' Tabs without the prefix use their whole caption as the work order.
                     CurrentPCWO = tcMain.SelectedTab.Text
@@ -282,7 +280,7 @@ Partial Public Class frmMain
             ' prefix rule as the tab change handler.
             If CurrentPCWO Is Nothing Then
                 If tcMain.SelectedTab.Text.StartsWith("Wrk Ordr:") Then
-                    CurrentPCWO = tcMain.SelectedTab.Text.Substring(9)
+                    CurrentPCWO = tcMain.SelectedTab.Text.Substring(9).Trim
                 Else
                     CurrentPCWO = tcMain.SelectedTab.Text
                 End If

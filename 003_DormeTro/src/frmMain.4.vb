@@ -437,7 +437,7 @@ Partial Public Class frmMain
     ''' <summary>
     ''' This reuses the open checkout record for this ID in CurrentZone if there is one, and
     ''' otherwise builds a new record. It returns Nothing when no tool is linked to the ID. TagID is
-    ''' set to pID even when pID is a device ID.
+    ''' the tag read, or the tool's tag (its ID when it has none) when pID is a device ID.
     ''' </summary>
     Private Function CreateActivityRecord(ByVal pID As String, Optional ByVal pParmType As String = "TID") As ActivityRecord
         Dim Existing_AR As ActivityRecord = Nothing
@@ -466,7 +466,7 @@ Partial Public Class frmMain
             If (FME_AR.ToolRec IsNot Nothing) Then
                 FME_AR.Timestamp = Now
                 FME_AR.ToolId = FME_AR.ToolRec.ToolId
-                FME_AR.TagID = pID
+                FME_AR.TagID = If(pParmType = "TID", pID, If(FME_AR.ToolRec.TagID, pID))
 
                 Return FME_AR
             Else

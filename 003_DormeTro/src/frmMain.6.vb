@@ -343,7 +343,7 @@ Partial Public Class frmMain
     Private Sub SignInToolStripMenuItem1_Click(sender As Object, e As EventArgs) Handles SignInToolStripMenuItem1.Click
         ' Everyone is signed out first, so a successful sign-in leaves exactly one user and
         ' reaches the single-user menu branch.
-        If CurrentUsers.Count > 0 Then GetEmployeeBadge("SIGNOUT")
+        If CurrentUsers IsNot Nothing AndAlso CurrentUsers.Count > 0 Then GetEmployeeBadge("SIGNOUT")
         GetEmployeeBadge("SIGNIN")
         Globals.CurrentState = AppState.IDLE
     End Sub

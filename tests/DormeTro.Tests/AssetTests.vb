@@ -128,14 +128,16 @@ Public Class AssetTests
         Scripts(GetType(T)) = Sub(f) script(DirectCast(f, T))
     End Sub
 
-    ' A scripted dialog gets its script (run after this tick); any other modal window is a message
-    ' box: its text is recorded and it is answered with Answer. A window open 60 s is closed.
+    ' A loaded scripted dialog gets its script (run after this tick); any other modal window is a
+    ' message box: its text is recorded and it is answered with Answer. A window open 60 s is closed.
     Private Sub Pump_Tick(sender As Object, e As EventArgs) Handles Pump.Tick
         For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not w.Modal Then Continue For
             If Started.ContainsKey(w) Then
                 If Now > Started(w).AddSeconds(60) Then Seen.Add("timeout: " & w.Text) : w.Close()
             ElseIf Scripts.ContainsKey(w.GetType()) Then
+                ' Not while the dialog's Load pumps messages (DoEvents): the script starts after it.
+                If New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnLoad") Then Continue For
                 Started(w) = Now
                 Dim script = Scripts(w.GetType())
                 w.BeginInvoke(Sub() script(w))
@@ -155,9 +157,16 @@ Public Class AssetTests
         Dim added As String = "", loaded As String = "", updated As String = ""
         OnDialog(Of frmEditAsset)(
             Sub(f)
+                Dim sm0 = CType(GetType(frmEditAsset).GetField("_SysMgr", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), SystemManager)
+                TestContext.Progress.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG script start " & f.tsslReaderStatus.Text)
+                AddHandler sm0.StatusChange, Sub(x, st) TestContext.Progress.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG status " & st.ToString)
+                AddHandler sm0.TagRead, Sub(x) TestContext.Progress.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG tags " & String.Join(",", x))
                 WaitFor(Function() f.tsslReaderStatus.Text = "(( Scanning ))")
+                Dim sm = CType(GetType(frmEditAsset).GetField("_SysMgr", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f), SystemManager)
+                TestContext.Progress.WriteLine("DBG edit: " & f.tsslReaderStatus.Text & " / " & f.lblMessage.Text & " tmr " & f.tmrReaderStartup.Enabled & " conn " & sm.isConnected & " auto " & sm.isAutoScanning & " rs " & GetType(frmEditAsset).GetField("ReaderStatus", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(f).ToString)
                 Present(T1)
                 WaitFor(Function() f.txtTagID.Text = T1)
+                TestContext.Progress.WriteLine("DBG edit2: " & f.tsslReaderStatus.Text & " / " & f.lblMessage.Text & " / " & f.txtTagID.Text)
                 f.txtToolID.Text = "AST-1"
                 f.txtDescription.Text = "Torque wrench"
                 f.txtSerialNumber.Text = "SN-AST-1"
@@ -173,6 +182,7 @@ Public Class AssetTests
                 ' Scanning is back on and the tag is still in the field: the asset comes back.
                 WaitFor(Function() f.txtToolID.Text = "AST-1")
                 loaded = f.txtDescription.Text
+                TestContext.Progress.WriteLine("DBG edit3: " & added & " / " & f.lblMessage.Text & " / " & f.txtTagID.Text & " / " & f.txtToolID.Text)
                 Present()
                 f.txtNotes.Text = "Recalibrated"
                 f.btnSave.PerformClick()
@@ -180,6 +190,7 @@ Public Class AssetTests
                 f.btnCancel.PerformClick()
             End Sub)
         Main.TagInitializationToolStripMenuItem.PerformClick()
+        Settle()
 
         CollectionAssert.IsEmpty(Seen)
         Assert.AreEqual({"Tool & Tag Association Added.", "Torque wrench", "Tool Record Updated."}, {added, loaded, updated})
@@ -196,7 +207,12 @@ Public Class AssetTests
     ''' frmMarkItemAs (the scanned tool selected, the field empty again) and "Done" closes it.
     ''' </summary>
     Private Sub MarkItemAs(tid As String, act As Action(Of frmMarkItemAs))
-        OnDialog(Of frmWaitForBadgeTag)(Sub(w) Present(tid))
+        TestContext.Progress.WriteLine("DBG before: " & Main.tsslReaderStatus.Text & " state " & Globals.CurrentState.ToString & " E rows " & String.Join(",", If(Row("SELECT count(*) FROM ActivityLog WHERE ToolID LIKE 'AST-%' AND ActionCode='E'"), {""})))
+        OnDialog(Of frmWaitForBadgeTag)(Sub(w)
+                                            Present(tid)
+                                            WaitFor(Function() Not w.Visible, 5)
+                                            TestContext.Progress.WriteLine("DBG wait: " & Main.tsslReaderStatus.Text & " state " & Globals.CurrentState.ToString & " msg " & Main.tsslMessage.Text & " E rows " & String.Join(",", If(Row("SELECT count(*) FROM ActivityLog WHERE ToolID LIKE 'AST-%' AND ActionCode='E'"), {""})))
+                                        End Sub)
         OnDialog(Of frmMarkItemAs)(
             Sub(m)
                 Present()
@@ -205,6 +221,12 @@ Public Class AssetTests
                 m.btnDone.PerformClick()
             End Sub)
         Main.SendToRetrnFrmMaintenanceToolStripMenuItem.PerformClick()
+        Settle()
+    End Sub
+
+    ''' <summary>The user's pause after a dialog: the reader's answers to the last commands arrive.</summary>
+    Private Shared Sub Settle()
+        WaitFor(Function() False, 2)
     End Sub
 
     Private Shared Sub SelectTool(m As frmMarkItemAs, id As String)

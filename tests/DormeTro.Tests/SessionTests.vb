@@ -37,10 +37,9 @@ Public Class SessionTests
         ConfigFile = DirectCast(App.Configuration.Provider, ConfigurationFileConfigurationProvider(Of AppConfig)).ConfigurationFile
         SavedConfig = File.ReadAllBytes(ConfigFile)
         DeleteData()
-        Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES ('S901', 'Signin', 'Sam', 0, 1)")
-        Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES ('S902', 'Gone', 'Ina', 0, 0)")
-        Exec("INSERT INTO Zones (Zone, Active) VALUES ('SESZ1', 1); INSERT INTO Zones (Zone, Active) VALUES ('SESZ2', 0)")
-        Exec("INSERT INTO ToolStatus (ToolID, TimeStamp, EmployeeID, CurrentStatus, CurrentZone, CurrentWorkGroup, Quantity, CurrentWorkOrder) VALUES ('SES-1', @p0, 'S901', 'O', 'SESZ1', '', 0, 'WO-SES')", Today)
+        Query("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES ('S900', 'Boss', 'Ada', 1, 1), " &
+              "('S901', 'Signin', 'Sam', 0, 1), ('S902', 'Gone', 'Ina', 0, 0); INSERT INTO Zones (Zone, Active) VALUES ('SESZ1', 1), ('SESZ2', 0)")
+        Query("INSERT INTO ToolStatus (ToolID, TimeStamp, EmployeeID, CurrentStatus, CurrentZone, CurrentWorkGroup, Quantity, CurrentWorkOrder) VALUES ('SES-1', @p0, 'S901', 'O', 'SESZ1', '', 0, 'WO-SES')", Today)
         Globals.CoreService = Nothing
         Globals.CurrentUsers = Nothing
         Field = Path.GetTempFileName()
@@ -75,21 +74,11 @@ Public Class SessionTests
     End Sub
 
     Private Shared Sub DeleteData()
-        Exec("DELETE FROM UserActivity WHERE UserID LIKE 'S9%'; DELETE FROM Employees WHERE EmployeeId LIKE 'S9%'")
-        Exec("DELETE FROM ToolStatus WHERE ToolID = 'SES-1'; DELETE FROM Zones WHERE Zone LIKE 'SESZ%'")
+        Query("DELETE FROM UserActivity WHERE UserID LIKE 'S9%'; DELETE FROM Employees WHERE EmployeeId LIKE 'S9%'")
+        Query("DELETE FROM ToolStatus WHERE ToolID = 'SES-1'; DELETE FROM Zones WHERE Zone LIKE 'SESZ%'")
     End Sub
 
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ''' <summary>The rows of a query, each row's columns joined by ":".</summary>
+    ''' <summary>Runs SQL; the rows it reads, each row's columns joined by ":".</summary>
     Private Shared Function Query(sql As String, ParamArray values() As Object) As List(Of String)
         Dim rows As New List(Of String)
         Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
@@ -106,9 +95,9 @@ Public Class SessionTests
         Return rows
     End Function
 
-    ''' <summary>UserActivity rows written since the test began, as "UserID:ActionCode".</summary>
+    ''' <summary>This fixture's UserActivity rows written since the test began, as "UserID:ActionCode".</summary>
     Private Function Activity() As List(Of String)
-        Return Query("SELECT UserID, ActionCode FROM UserActivity WHERE UserActivityID > @p0 ORDER BY UserActivityID", Mark)
+        Return Query("SELECT UserID, ActionCode FROM UserActivity WHERE UserActivityID > @p0 AND UserID LIKE 'S9%' ORDER BY UserActivityID", Mark)
     End Function
 
     Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
@@ -121,11 +110,21 @@ Public Class SessionTests
         Return True
     End Function
 
+    ' A snapshot of Application.OpenForms, taken again when the splash's thread changed it meanwhile.
+    Private Shared Function OpenForms() As List(Of Form)
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToList()
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
+
     ' The newest modal window gets the next answer once (again after another window was answered, as
     ' frmReadBadge stays open after a refused badge); with no answer left it is cancelled. The answer
     ' runs after this tick returns, so the timer goes on ticking in any dialog the answer opens.
     Private Sub Responder_Tick(sender As Object, e As EventArgs) Handles Responder.Tick
-        Dim w = Application.OpenForms.Cast(Of Form).LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
+        Dim w = OpenForms().LastOrDefault(Function(f) f.Modal AndAlso f.Visible)
         If w Is Nothing OrElse w Is LastAnswered OrElse (Not Started AndAlso TypeOf w Is frmReadBadge) Then Return
         LastAnswered = w
         Dim text = w.GetType().GetField("msgbox_text", NonPublic)
@@ -153,26 +152,21 @@ Public Class SessionTests
                End Sub
     End Function
 
-    Private Sub Click(item As ToolStripMenuItem, ParamArray answered() As Action(Of Form))
+    ''' <summary>Clicks a menu item or a label as a user does; the dialogs it opens get these answers.</summary>
+    Private Sub Click(target As Object, ParamArray answered() As Action(Of Form))
         LastAnswered = Nothing
-        For Each a In answered
-            Answers.Enqueue(a)
-        Next
-        item.PerformClick()
+        Array.ForEach(answered, AddressOf Answers.Enqueue)
+        If TypeOf target Is ToolStripItem Then
+            DirectCast(target, ToolStripItem).PerformClick()
+        Else
+            GetType(Control).GetMethod("OnClick", NonPublic).Invoke(target, {EventArgs.Empty})
+        End If
         Application.DoEvents()
     End Sub
 
     Private Shared Function User(id As String, last As String, first As String, admin As Boolean) As List(Of EmployeeRecord)
         Return New List(Of EmployeeRecord) From {New EmployeeRecord(id, last, first, "", admin, True)}
     End Function
-
-    Private Sub ClickZone(ParamArray answered() As Action(Of Form))
-        LastAnswered = Nothing
-        For Each a In answered
-            Answers.Enqueue(a)
-        Next
-        GetType(Control).GetMethod("OnClick", NonPublic).Invoke(Main.lblZoneValue, {EventArgs.Empty})
-    End Sub
 
     Private Shared Function PickZone(zone As String, Optional listed As List(Of String) = Nothing) As Action(Of Form)
         Return Sub(f)
@@ -185,11 +179,11 @@ Public Class SessionTests
 
     <Test, Order(1)>
     Public Sub SignIn_SignsEveryoneOut_AndSignsInTheBadgeTyped()
-        Globals.CurrentUsers = User("0", "Admin", "Default", True)
+        Globals.CurrentUsers = User("S900", "Boss", "Ada", True)
         Click(Main.SignInToolStripMenuItem1, Badge("S901"))
 
         CollectionAssert.AreEqual({SignInPrompt}, Seen)
-        CollectionAssert.AreEqual({"0:O", "S901:I"}, Activity())
+        CollectionAssert.AreEqual({"S900:O", "S901:I"}, Activity())
         Assert.AreEqual("S901", Globals.CurrentUsers.Single().EmployeeId)
         Assert.AreEqual("Current User:" & vbCrLf & "Sam Signin", Main.CurrentUserToolStripMenuItem.Text)
         Assert.IsFalse(Globals.IsReadOnly)
@@ -214,14 +208,14 @@ Public Class SessionTests
 
     <Test, Order(3)>
     Public Sub UnknownBadge_WithAnAdminID_RegistersTheEmployee_AndSignsThemIn()
-        Globals.CurrentUsers = User("0", "Admin", "Default", True)
-        Click(Main.SignInToolStripMenuItem1, Badge("S903"), Reply(DialogResult.Yes), Typed("0"), Typed("Nia"), Typed("New"))
+        Globals.CurrentUsers = User("S900", "Boss", "Ada", True)
+        Click(Main.SignInToolStripMenuItem1, Badge("S903"), Reply(DialogResult.Yes), Typed("S900"), Typed("Nia"), Typed("New"))
 
         CollectionAssert.AreEqual({SignInPrompt, "Employee Information not found.  Would you like to set up a new employee?",
                                    "Enter admin Employee ID to proceed", "Enter the First Name", "Enter the Last Name"}, Seen)
         CollectionAssert.AreEqual({"S903:New:Nia:0:1"}, Query("SELECT EmployeeId, LastName, FirstName, EmployeeSecurity, Active FROM Employees WHERE EmployeeId = 'S903'"))
         Assert.AreEqual("Current User:" & vbCrLf & "Nia New", Main.CurrentUserToolStripMenuItem.Text)
-        CollectionAssert.AreEqual({"0:O", "S903:I"}, Activity())
+        CollectionAssert.AreEqual({"S900:O", "S903:I"}, Activity())
     End Sub
 
     <Test, Order(4)>
@@ -234,7 +228,7 @@ Public Class SessionTests
               Badge("S9NONE"), Reply(DialogResult.No), Reply(DialogResult.OK),
               Badge("S902"), Reply(DialogResult.OK),
               Badge("S9NONE"), Reply(DialogResult.Yes), Typed("S901"), Reply(DialogResult.OK), Reply(DialogResult.OK),
-              Badge("S9NONE"), Reply(DialogResult.Yes), Typed("0"), Typed("Al"), Typed("  "), Reply(DialogResult.OK), Reply(DialogResult.Cancel), Reply(DialogResult.OK),
+              Badge("S9NONE"), Reply(DialogResult.Yes), Typed("S900"), Typed("Al"), Typed("  "), Reply(DialogResult.OK), Reply(DialogResult.Cancel), Reply(DialogResult.OK),
               Sub(f) DirectCast(f, frmReadBadge).btnCancel.PerformClick())
 
         CollectionAssert.AreEqual({"Scan a Dosimeter Bar Code or Enter a Social Security Number",
@@ -244,7 +238,7 @@ Public Class SessionTests
                                    create, "Enter admin Employee ID to proceed", "Enter the First Name", "Enter the Last Name",
                                    "You must enter a last name", "Enter the Last Name", cannot},
                                   Seen.Where(Function(s) s <> SignInPrompt))
-        Assert.AreEqual(6, Seen.Count(Function(s) s = SignInPrompt), "the badge dialog stays open after each refusal")
+        Assert.AreEqual(6, Seen.Where(Function(s) s = SignInPrompt).Count(), "the badge dialog stays open after each refusal")
         Assert.AreEqual("Action Cancelled", Main.tsslMessage.Text)
         Assert.IsTrue(Globals.IsReadOnly)
         CollectionAssert.IsEmpty(Query("SELECT EmployeeId FROM Employees WHERE EmployeeId = 'S9NONE'"))
@@ -253,9 +247,9 @@ Public Class SessionTests
 
     <Test, Order(5)>
     Public Sub ZoneClick_MovesTheStation_SavesLastZone_AndShowsTheZonesWorkOrders()
-        Globals.CurrentUsers = User("0", "Admin", "Default", True)
+        Globals.CurrentUsers = User("S900", "Boss", "Ada", True)
         Dim listed As New List(Of String)
-        ClickZone(PickZone("SESZ1", listed))
+        Click(Main.lblZoneValue, PickZone("SESZ1", listed))
 
         CollectionAssert.AreEqual({"Select Storage Area"}, Seen)
         CollectionAssert.Contains(listed, "SESZ1")
@@ -273,11 +267,11 @@ Public Class SessionTests
         Globals.CurrentZone = "Zone"
         Main.lblZoneValue.Text = "Zone"
         Globals.CurrentUsers = User("S901", "Signin", "Sam", False)
-        ClickZone()
+        Click(Main.lblZoneValue)
         CollectionAssert.IsEmpty(Seen, "no dialog for a non-admin")
 
-        Globals.CurrentUsers = User("0", "Admin", "Default", True)
-        ClickZone(PickZone(Nothing), Reply(DialogResult.OK), Sub(f) DirectCast(f.Controls.Find("btnCancel", True).Single(), Button).PerformClick())
+        Globals.CurrentUsers = User("S900", "Boss", "Ada", True)
+        Click(Main.lblZoneValue, PickZone(Nothing), Reply(DialogResult.OK), Sub(f) DirectCast(f.Controls.Find("btnCancel", True).Single(), Button).PerformClick())
         CollectionAssert.AreEqual({"Select Storage Area", "Nothing selected", "Select Storage Area"}, Seen)
         Assert.AreEqual("Zone", Globals.CurrentZone, "Cancel keeps the zone")
         Assert.AreEqual("Zone", Main.lblZoneValue.Text)
@@ -287,14 +281,15 @@ Public Class SessionTests
     Public Sub Reader_RaisesTagReadWithTheFieldsTIDs_AndItsStatusFollowsTheLink()
         Dim mgr = DirectCast(GetType(frmMain).GetProperty("SysMgr", NonPublic).GetValue(Main), SystemManager)
         Dim batches As New List(Of List(Of String))
-        Dim record As SystemManager.TagReadDelegate = Sub(tids)
+        Dim record As SystemManager.TagReadDelegate = Sub(read)
                                                           SyncLock batches
-                                                              batches.Add(tids)
+                                                              batches.Add(read)
                                                           End SyncLock
                                                       End Sub
         Dim tids = {"E2801160600002084F1A0B01", "E2801160600002084F1A0B02"}
         AddHandler mgr.TagRead, record
-        File.WriteAllLines(Field, {tids(0) & " 3000AA", tids(1)})
+        File.WriteAllLines(Field & ".new", {tids(0) & " 3000AA", tids(1)})
+        File.Replace(Field & ".new", Field, Nothing)    ' at once, so no report sees half of it
         Assert.IsTrue(WaitFor(Function()
                                   SyncLock batches
                                       Return batches.Count > 0
@@ -304,16 +299,17 @@ Public Class SessionTests
         File.WriteAllText(Field, "")
         CollectionAssert.AreEquivalent(tids, batches(0))
         Assert.IsTrue(WaitFor(Function() tids.Contains(Main.lblTagID.Text)), "frmMain got the read")
+        ' An unknown tag stops the scan (CreateActivityRecord); Idle brings it back.
+        Assert.IsTrue(WaitFor(Function() mgr.isAutoScanning AndAlso Main.tsslReaderStatus.Text = "(( Scanning ))"), "scanning after the read")
 
         Dim texts As New List(Of String)
         AddHandler Main.tsslReaderStatus.TextChanged, Sub() texts.Add(Main.tsslReaderStatus.Text)
         Reader.Kill()
-        Assert.IsTrue(WaitFor(Function() texts.Contains("Stopped") AndAlso texts.Contains("Initializing")), "link loss shown")
+        Assert.IsTrue(WaitFor(Function() texts.Contains("Stopped") AndAlso texts.LastIndexOf("Error") > texts.IndexOf("Initializing")), "link loss shown")
         Assert.AreEqual(Color.Red, Main.tsslReaderStatus.BackColor)
         Reader = Process.Start(Reader.StartInfo)
         Assert.IsTrue(WaitFor(Function() Main.tsslReaderStatus.Text = "(( Scanning ))", 30), "auto-scan again")
-        Assert.IsTrue(texts.IndexOf("On-Line") > texts.IndexOf("Stopped"))
-        CollectionAssert.Contains(texts, "Error")
+        Assert.IsTrue(texts.LastIndexOf("On-Line") > texts.LastIndexOf("Stopped"), String.Join(" / ", texts))
         Assert.IsTrue(Main.tmrScanFlasher.Enabled, "scanning flashes")
     End Sub
 
@@ -332,7 +328,7 @@ Public Class SessionTests
         Main.AboutToolStripMenuItem.PerformClick()
         Dim splash As frmSplashTrans = Nothing
         Assert.IsTrue(WaitFor(Function()
-                                  splash = Application.OpenForms.OfType(Of frmSplashTrans).FirstOrDefault()
+                                  splash = OpenForms().OfType(Of frmSplashTrans).FirstOrDefault()
                                   Return splash IsNot Nothing AndAlso Not splash.lblVersion.Text.Contains("{0}")
                               End Function), "no splash")
         Assert.AreEqual(asm.GetCustomAttribute(Of AssemblyTitleAttribute)().Title, splash.lblname.Text)
@@ -341,13 +337,13 @@ Public Class SessionTests
         splash.BeginInvoke(Sub() GetType(Control).GetMethod("OnClick", NonPublic).Invoke(splash, {EventArgs.Empty}))
         Assert.IsTrue(WaitFor(Function() Not Main.bwSplashy.IsBusy, 5))
         Assert.Less((Now - shown).TotalSeconds, 2, "closed by the click, not by the fade")
-        Assert.IsFalse(Application.OpenForms.OfType(Of frmSplashTrans).Any())
+        Assert.IsFalse(OpenForms().OfType(Of frmSplashTrans).Any())
     End Sub
 
     <Test, Order(10)>
     Public Sub Exit_ShutsTheReaderDown_AndLogsTheUsersOut()
         Dim mgr = DirectCast(GetType(frmMain).GetProperty("SysMgr", NonPublic).GetValue(Main), SystemManager)
-        Dim reader = mgr.mImpinj
+        Dim control = mgr.mImpinj
         Globals.CurrentUsers = User("S901", "Signin", "Sam", False)
         Click(Main.ExitToolStripMenuItem)
 
@@ -356,8 +352,8 @@ Public Class SessionTests
         CollectionAssert.AreEqual({"S901:O"}, Activity())
         CollectionAssert.IsEmpty(Globals.CurrentUsers)
         Assert.IsNull(mgr.mImpinj)
-        Assert.IsFalse(reader.IsConnected)
-        Assert.IsFalse(reader.IsRunning)
+        Assert.IsFalse(control.IsConnected)
+        Assert.IsFalse(control.IsRunning)
     End Sub
 
 End Class
