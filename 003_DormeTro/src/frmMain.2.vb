@@ -35,7 +35,7 @@ Partial Public Class frmMain
                 ' The upgrade runs only while SettingsUpgraded is False. The flag is set and
                 ' written only after Initialize returns, so a failing Initialize leaves it False
                 ' and the upgrade is tried again on the next start.
-                If Not App.Configuration.SettingsUpgraded Then
+                If Not CBool(App.Configuration.SettingsUpgraded) Then
                     App.Configuration.Initialize()
                     App.Configuration.SettingsUpgraded = True
                     App.Configuration.Write()
@@ -99,7 +99,7 @@ Partial Public Class frmMain
                 ' Iterate over a copy, because logged-out users are removed from CurrentUsers
                 ' inside the loop. A user whose log-out record fails to insert stays in the
                 ' collection.
-                For Each r In CurrentUsers.ToList()
+                For Each r In If(CurrentUsers, New List(Of EmployeeRecord)).ToList()
 
                     ' "O" records a log-out for this user.
                     If Not CoreService.InsertUserLogin(r, "O") Then

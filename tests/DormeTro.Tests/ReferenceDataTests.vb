@@ -83,15 +83,19 @@ Public Class ReferenceDataTests
                                   End Try
                               End Sub)
             ElseIf TypeOf w Is frmReadBadge Then
+                ' OK with the next answer (Cancel when none); a badge dialog still open after it is answered again.
                 Dim badge = DirectCast(w, frmReadBadge)
                 Seen.Add(badge.lblMessage.Text)
-                badge.txtBadgeNumber.Text = Answers.Dequeue()
-                w.BeginInvoke(Sub() badge.btnOK.PerformClick())
+                badge.txtBadgeNumber.Text = If(Answers.Count > 0, Answers.Dequeue(), "")
+                w.BeginInvoke(Sub()
+                                  If badge.txtBadgeNumber.Text = "" Then badge.btnCancel.PerformClick() Else badge.btnOK.PerformClick()
+                                  Handled.Remove(badge)
+                              End Sub)
             Else
                 Dim box = w.Controls.OfType(Of TextBox)().FirstOrDefault()     ' an InputBox
                 Dim text = w.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Dim lbl = w.Controls.Find("lblText", True)                          ' a BigMessageBox
-                Seen.Add(If(text IsNot Nothing, CStr(text.GetValue(w)), If(lbl.Length > 0, lbl(0).Text, w.Controls.OfType(Of Label)().First().Text)))
+                Seen.Add(If(text IsNot Nothing, CStr(text.GetValue(w)), If(lbl.Length > 0, lbl(0).Text, If(w.Controls.OfType(Of Label)().FirstOrDefault()?.Text, w.Text))))
                 If box IsNot Nothing Then box.Text = If(Answers.Count > 0, Answers.Dequeue(), "")
                 w.DialogResult = If(box IsNot Nothing, If(box.Text = "", DialogResult.Cancel, DialogResult.OK), DialogResult.Yes)
             End If

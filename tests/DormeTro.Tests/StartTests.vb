@@ -51,7 +51,13 @@ Public Class StartTests
 
     ' Any modal window that is not frmReadBadge is recorded and closed, so a message cannot hang the run.
     Private Sub Dismisser_Tick(sender As Object, e As EventArgs) Handles Dismisser.Tick
-        For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
+        Dim Open As List(Of Form)
+        Try
+            Open = Application.OpenForms.Cast(Of Form).ToList()
+        Catch ex As InvalidOperationException
+            Return ' the splash's thread changed the list meanwhile; the next tick looks again
+        End Try
+        For Each w As Form In Open
             If w.Modal AndAlso TypeOf w IsNot frmReadBadge Then
                 Seen.Add(w.Text)
                 w.DialogResult = DialogResult.No
