@@ -143,6 +143,7 @@ Public Class ReferenceDataTests
         Assert.AreEqual(name, list.SelectedItem)
     End Sub
 
+    ' What a click on the link raises.
     Private Shared Sub Click(link As LinkLabel)
         GetType(LinkLabel).GetMethod("OnLinkClicked", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(link, {New LinkLabelLinkClickedEventArgs(link.Links(0))})
     End Sub
