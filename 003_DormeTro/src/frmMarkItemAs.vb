@@ -465,7 +465,7 @@ Public Class frmMarkItemAs
         Try
             ' Equal dates are accepted, and only an expiration strictly earlier than the
             ' inspection date is rejected. Setting e.Cancel keeps focus on the picker.
-            If dtpExpirationDAte.Value < dtpInspectionDate.Value Then
+            If dtpExpirationDAte.Value.Date < dtpInspectionDate.Value.Date Then
                 MsgBox("The Expiration Date can not be less than the Inspection Date", vbCritical, "Maintenance Date Error")
 
                 dtpExpirationDAte.Focus()

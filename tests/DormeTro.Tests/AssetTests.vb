@@ -143,19 +143,35 @@ Public Class AssetTests
         Scripts(GetType(T)) = Sub(f) script(DirectCast(f, T))
     End Sub
 
-    ' A loaded scripted dialog gets its script (run after this tick); any other modal window is a
-    ' message box: its text is recorded and it is answered by Answer. A window open 60 s is closed.
+    ' A loaded scripted dialog gets its script (run after this tick; an exception in it is recorded);
+    ' any other modal window is a message box: its text is recorded and it is answered by Answer.
+    ' A window open 60 s is closed.
     Private Sub Pump_Tick(sender As Object, e As EventArgs) Handles Pump.Tick
-        For Each w As Form In Application.OpenForms.Cast(Of Form).ToList()
-            If Not w.Modal Then Continue For
+        Dim open As List(Of Form)
+        Try
+            open = Application.OpenForms.Cast(Of Form).ToList()
+        Catch ex As InvalidOperationException
+            Return ' the splash's thread changed the list meanwhile
+        End Try
+        For Each w In open.Where(Function(f) f.Modal)
             If Started.ContainsKey(w) Then
-                If Now > Started(w).AddSeconds(60) Then Seen.Add("timeout: " & w.Text) : w.Close()
+                If Now > Started(w).AddSeconds(60) Then
+                    Seen.Add("timeout: " & w.Text)
+                    Started(w) = Date.MaxValue.AddDays(-1)
+                    w.BeginInvoke(New Action(AddressOf w.Close))
+                End If
             ElseIf Scripts.ContainsKey(w.GetType()) Then
                 ' Not while the dialog's Load pumps messages (DoEvents): the script starts after it.
                 If New StackTrace().GetFrames().Any(Function(fr) fr.GetMethod().Name = "OnLoad") Then Continue For
                 Started(w) = Now
-                Dim script = Scripts(w.GetType())
-                w.BeginInvoke(Sub() script(w))
+                Dim script = Scripts(w.GetType()), dialog = w
+                w.BeginInvoke(Sub()
+                                  Try
+                                      script(dialog)
+                                  Catch ex As Exception
+                                      Seen.Add("script: " & ex.Message)
+                                  End Try
+                              End Sub)
             ElseIf TypeOf w IsNot frmReadBadge Then
                 Dim field = w.GetType().GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                 Dim text = If(field IsNot Nothing, CStr(field.GetValue(w)), w.Text)
@@ -172,8 +188,19 @@ Public Class AssetTests
     Private Sub EditAsset(act As Action(Of frmEditAsset))
         OnDialog(Of frmEditAsset)(
             Sub(f)
+                Dim bf = BindingFlags.NonPublic Or BindingFlags.Instance
+                Dim sm0 = CType(GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f), SystemManager)
+                Dim dump = Function(tag As String) Now.ToString("HH:mm:ss.fff") & " DBG " & tag & " [" & f.txtTagID.Text & "] [" & f.lblMessage.Text & "] [" & f.txtToolID.Text & "] " & CStr(GetType(frmEditAsset).GetField("DataBaseAction", bf).GetValue(f)) & " last=" & CStr(GetType(frmEditAsset).GetField("LastTagID", bf).GetValue(f)) & " st=" & f.tsslReaderStatus.Text & " sysmgrsame=" & (sm0 Is GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f))
+                Console.WriteLine(dump("start"))
+                AddHandler sm0.StatusChange, Sub(x, st) Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG status " & st.ToString & " thread " & Thread.CurrentThread.ManagedThreadId)
+                AddHandler sm0.TagRead, Sub(x)
+                                            Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG tags " & String.Join(",", x))
+                                            f.BeginInvoke(Sub() Console.WriteLine(dump("aftertag")))
+                                        End Sub
                 WaitFor(Function() f.tsslReaderStatus.Text = "(( Scanning ))")
+                Console.WriteLine(dump("scanning"))
                 act(f)
+                Console.WriteLine(dump("end"))
                 Present()
                 f.btnCancel.PerformClick()
             End Sub)
@@ -187,6 +214,7 @@ Public Class AssetTests
         EditAsset(Sub(f)
                       Present(Tid(1))
                       WaitFor(Function() f.txtTagID.Text = Tid(1))
+                      Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG waited [" & f.txtTagID.Text & "]")
                       f.txtToolID.Text = Id(1)
                       f.txtDescription.Text = "Torque wrench"
                       f.txtSerialNumber.Text = "SN-1"
@@ -238,8 +266,8 @@ Public Class AssetTests
                                f.txtUnitCost.Text = "5"
                                f.txtMaintInterval.Text = "400"
                            End Sub)
-                      save(Sub() f.txtMaintInterval.Text = "6")
                       save(Sub()
+                               f.txtMaintInterval.Text = "6"
                                f.txtToolID.Text = Id(1)
                                f.dtpInServiceDate.Value = Today
                                f.dtpOutServiceDate.Value = Today.AddDays(-5)
@@ -258,8 +286,8 @@ Public Class AssetTests
 
         CollectionAssert.AreEqual({"The Tag ID is not valid!  Please correct", "The Tool ID is not valid!  Please correct",
                                    "The Serial Number is not valid!  Please correct", "The Disposition is not valid!  Please correct",
-                                   "The Category is not valid!  Please correct", "The Unit Cost is not valid!  Please correct",
-                                   "The Maintenance Interval is not valid!  Please correct", "A Device already exists with this ToolID",
+                                   "The Category is not valid!  Please correct", "A Device already exists with this ToolID",
+                                   "The Unit Cost is not valid!  Please correct", "The Maintenance Interval is not valid!  Please correct",
                                    "The Out of Service Date must be greater than the In Service Date.", "Invalid Maintenance Due Date, Please correct.",
                                    "Tool ID cannot be changed to an ID that already exists in the database!"}, Seen)
         CollectionAssert.IsEmpty(Rows("SELECT ToolID FROM Tools WHERE ToolID = @p0 UNION SELECT AssetId FROM TagAssoc WHERE TagId = @p1", Id(1), Tid(1)))
@@ -393,7 +421,7 @@ Public Class AssetTests
 
     <Test>
     Public Sub Inventory_UnknownTag_StopRefused_ThenCancel_WritesNothing()
-        Dim status As String = ""
+        Dim status As String = "", before = Rows("SELECT InventoryID FROM InventoryMaster WHERE Location = @p0", Zone)
         Answer = Function(text) If(text.StartsWith("Are you sure"), DialogResult.Yes, DialogResult.No)
         Inventory(Sub(f)
                       Present(Tid(9))
@@ -408,7 +436,7 @@ Public Class AssetTests
         Assert.AreEqual(2, Seen.Count)
         StringAssert.EndsWith(" Item(s) were expected, but 0 were found.  Do you still want to stop the inventory?", Seen(0))
         Assert.AreEqual("Are you sure you want to cancel this inventory?", Seen(1))
-        CollectionAssert.IsEmpty(Rows("SELECT InventoryID FROM InventoryMaster WHERE Location = @p0", Zone))
+        CollectionAssert.AreEqual(before, Rows("SELECT InventoryID FROM InventoryMaster WHERE Location = @p0", Zone))
     End Sub
 
 End Class
