@@ -13,7 +13,7 @@ Imports DormeTro
 ''' tags and the employee CIO1 are inserted here and deleted afterwards. Badge, message and input
 ''' boxes are answered by a timer.
 ''' </summary>
-<TestFixture, Apartment(ApartmentState.STA), Explicit("Unfinished: passes alone but not yet in the full run; see the closing note")>
+<TestFixture, Apartment(ApartmentState.STA), Explicit("Unfinished: not yet green in the full run; see the closing note")>
 Public Class CheckInOutTests
 
     Private Const Zone As String = "CIOZ", Worker As String = "CIO1"
