@@ -21,9 +21,13 @@ mkdir -p "$(dirname "$shim")" && cc -shared -fPIC -O2 -o "$shim" tests/RenleTro.
 
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
+# Run where the program runs (start.sh): its output folder holds ItemScanned.wav, which the scan handlers read.
+root=$PWD
+cd tests/DormeTro.Tests/bin/Debug/net48
 xvfb-run -a -s "-screen 0 1280x1024x24" \
-    env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result=tests/TestResult.xml "${dlls[@]}"
+    env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$root/tests/TestResult.xml" "${dlls[@]/#/$root/}"
 status=$?
+cd "$root"
 
 python3 - <<'PY'
 import xml.etree.ElementTree as ET
