@@ -59,10 +59,10 @@ Public Class AssetTests
 
     <OneTimeTearDown>
     Public Sub StopStation()
-        Main?.Close()
+        Main.Close()
         WaitFor(Function() False, 3)
-        Pump?.Dispose()
-        If Reader IsNot Nothing AndAlso Not Reader.HasExited Then Reader.Kill()
+        Pump.Dispose()
+        If Not Reader.HasExited Then Reader.Kill()
         File.Delete(Field)
         DeleteData()
         App.Configuration = New AppConfig
@@ -74,11 +74,6 @@ Public Class AssetTests
         Seen.Clear()
         Scripts.Clear()
         Answer = Function(text) DialogResult.Yes
-    End Sub
-
-    <TearDown>
-    Public Sub DeleteTool1()
-        Exec("DELETE FROM TagAssoc WHERE AssetId = @p0; DELETE FROM ToolStatus WHERE ToolID = @p0; DELETE FROM Tools WHERE ToolID = @p0", Id(1))
     End Sub
 
     Private Shared Sub DeleteData()
@@ -193,8 +188,19 @@ Public Class AssetTests
     Private Sub EditAsset(act As Action(Of frmEditAsset))
         OnDialog(Of frmEditAsset)(
             Sub(f)
+                Dim bf = BindingFlags.NonPublic Or BindingFlags.Instance
+                Dim sm0 = CType(GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f), SystemManager)
+                Dim dump = Function(tag As String) Now.ToString("HH:mm:ss.fff") & " DBG " & tag & " [" & f.txtTagID.Text & "] [" & f.lblMessage.Text & "] [" & f.txtToolID.Text & "] " & CStr(GetType(frmEditAsset).GetField("DataBaseAction", bf).GetValue(f)) & " last=" & CStr(GetType(frmEditAsset).GetField("LastTagID", bf).GetValue(f)) & " st=" & f.tsslReaderStatus.Text & " sysmgrsame=" & (sm0 Is GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f))
+                Console.WriteLine(dump("start"))
+                AddHandler sm0.StatusChange, Sub(x, st) Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG status " & st.ToString & " thread " & Thread.CurrentThread.ManagedThreadId)
+                AddHandler sm0.TagRead, Sub(x)
+                                            Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG tags " & String.Join(",", x))
+                                            f.BeginInvoke(Sub() Console.WriteLine(dump("aftertag")))
+                                        End Sub
                 WaitFor(Function() f.tsslReaderStatus.Text = "(( Scanning ))")
+                Console.WriteLine(dump("scanning"))
                 act(f)
+                Console.WriteLine(dump("end"))
                 Present()
                 f.btnCancel.PerformClick()
             End Sub)
@@ -202,17 +208,13 @@ Public Class AssetTests
         Settle()
     End Sub
 
-    ''' <summary>Presents a tag to frmEditAsset until `loaded` holds and its reader has stopped after the read.</summary>
-    Private Sub Scan(f As frmEditAsset, tid As String, loaded As Func(Of Boolean))
-        Present(tid)
-        WaitFor(Function() loaded() AndAlso f.tsslReaderStatus.Text = "On-Line")
-    End Sub
-
     <Test>
     Public Sub TagInitialization_RegistersTheScannedTagsAsset_AndSavesAnEdit()
         Dim shown As New List(Of String)
         EditAsset(Sub(f)
-                      Scan(f, Tid(1), Function() f.txtTagID.Text = Tid(1))
+                      Present(Tid(1))
+                      WaitFor(Function() f.txtTagID.Text = Tid(1))
+                      Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG waited [" & f.txtTagID.Text & "]")
                       f.txtToolID.Text = Id(1)
                       f.txtDescription.Text = "Torque wrench"
                       f.txtSerialNumber.Text = "SN-1"
@@ -226,7 +228,7 @@ Public Class AssetTests
                       f.btnSave.PerformClick()
                       shown.Add(f.lblMessage.Text)
                       ' Scanning is back on and the tag is still in the field: the asset comes back.
-                      Scan(f, Tid(1), Function() f.txtToolID.Text = Id(1))
+                      WaitFor(Function() f.txtToolID.Text = Id(1))
                       shown.Add(f.txtDescription.Text)
                       Present()
                       f.txtNotes.Text = "Recalibrated"
@@ -241,6 +243,7 @@ Public Class AssetTests
         CollectionAssert.AreEqual({"I"}, Rows("SELECT CurrentStatus FROM ToolStatus WHERE ToolID = @p0", Id(1)))
         CollectionAssert.AreEqual({"T|" & Id(1)}, Rows("SELECT AssetType, AssetId FROM TagAssoc WHERE TagId = @p0", Tid(1)))
         Assert.IsTrue(WaitFor(Function() Main.tsslReaderStatus.Text = "(( Scanning ))"), "the main window's reader is back")
+        Exec("DELETE FROM TagAssoc WHERE AssetId = @p0; DELETE FROM ToolStatus WHERE ToolID = @p0; DELETE FROM Tools WHERE ToolID = @p0", Id(1))
     End Sub
 
     <Test>
@@ -251,7 +254,8 @@ Public Class AssetTests
                                      f.btnSave.PerformClick()
                                  End Sub
                       save(AddressOf Application.DoEvents)
-                      Scan(f, Tid(1), Function() f.txtTagID.Text = Tid(1))
+                      Present(Tid(1))
+                      WaitFor(Function() f.txtTagID.Text = Tid(1))
                       save(AddressOf Application.DoEvents)
                       save(Sub() f.txtToolID.Text = Id(2))
                       save(Sub() f.txtSerialNumber.Text = "SN-1")
@@ -275,7 +279,8 @@ Public Class AssetTests
                            End Sub)
                       ' A loaded asset renamed onto another's ID.
                       f.btnCancelTrans.PerformClick()
-                      Scan(f, Tid(2), Function() f.txtToolID.Text = Id(2))
+                      Present(Tid(2))
+                      WaitFor(Function() f.txtToolID.Text = Id(2))
                       save(Sub() f.txtToolID.Text = Id(3))
                   End Sub)
 
