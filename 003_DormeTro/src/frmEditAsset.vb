@@ -85,7 +85,7 @@ Public Class frmEditAsset
             Try
                 ' The flag is written back so this initialization runs only on the first load
                 ' after it is cleared.
-                If Not App.Configuration.SettingsUpgraded Then
+                If Not CBool(App.Configuration.SettingsUpgraded) Then
                     App.Configuration.Initialize()
                     App.Configuration.SettingsUpgraded = True
                     App.Configuration.Write()

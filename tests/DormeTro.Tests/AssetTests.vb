@@ -59,11 +59,11 @@ Public Class AssetTests
 
     <OneTimeTearDown>
     Public Sub StopStation()
-        Main.Close()
+        Main?.Close()
         WaitFor(Function() False, 3)
-        Pump.Dispose()
-        If Not Reader.HasExited Then Reader.Kill()
-        File.Delete(Field)
+        Pump?.Dispose()
+        If Reader IsNot Nothing AndAlso Not Reader.HasExited Then Reader.Kill()
+        If Field IsNot Nothing Then File.Delete(Field)
         DeleteData()
         App.Configuration = New AppConfig
         App.Configuration.Initialize()
@@ -74,6 +74,11 @@ Public Class AssetTests
         Seen.Clear()
         Scripts.Clear()
         Answer = Function(text) DialogResult.Yes
+    End Sub
+
+    <TearDown>
+    Public Sub DeleteTool1()
+        Exec("DELETE FROM TagAssoc WHERE AssetId = @p0; DELETE FROM ToolStatus WHERE ToolID = @p0; DELETE FROM Tools WHERE ToolID = @p0", Id(1))
     End Sub
 
     Private Shared Sub DeleteData()
@@ -145,7 +150,7 @@ Public Class AssetTests
 
     ' A loaded scripted dialog gets its script (run after this tick; an exception in it is recorded);
     ' any other modal window is a message box: its text is recorded and it is answered by Answer.
-    ' A window open 60 s is closed.
+    ' A dialog open 60 s is closed.
     Private Sub Pump_Tick(sender As Object, e As EventArgs) Handles Pump.Tick
         Dim open As List(Of Form)
         Try
@@ -158,7 +163,11 @@ Public Class AssetTests
                 If Now > Started(w).AddSeconds(60) Then
                     Seen.Add("timeout: " & w.Text)
                     Started(w) = Date.MaxValue.AddDays(-1)
-                    w.BeginInvoke(New Action(AddressOf w.Close))
+                    Dim dialog = w ' closed, or hidden if it refuses (hiding ends ShowDialog too)
+                    w.BeginInvoke(Sub()
+                                      dialog.Close()
+                                      dialog.Hide()
+                                  End Sub)
                 End If
             ElseIf Scripts.ContainsKey(w.GetType()) Then
                 ' Not while the dialog's Load pumps messages (DoEvents): the script starts after it.
@@ -188,19 +197,8 @@ Public Class AssetTests
     Private Sub EditAsset(act As Action(Of frmEditAsset))
         OnDialog(Of frmEditAsset)(
             Sub(f)
-                Dim bf = BindingFlags.NonPublic Or BindingFlags.Instance
-                Dim sm0 = CType(GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f), SystemManager)
-                Dim dump = Function(tag As String) Now.ToString("HH:mm:ss.fff") & " DBG " & tag & " [" & f.txtTagID.Text & "] [" & f.lblMessage.Text & "] [" & f.txtToolID.Text & "] " & CStr(GetType(frmEditAsset).GetField("DataBaseAction", bf).GetValue(f)) & " last=" & CStr(GetType(frmEditAsset).GetField("LastTagID", bf).GetValue(f)) & " st=" & f.tsslReaderStatus.Text & " sysmgrsame=" & (sm0 Is GetType(frmEditAsset).GetField("_SysMgr", bf).GetValue(f))
-                Console.WriteLine(dump("start"))
-                AddHandler sm0.StatusChange, Sub(x, st) Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG status " & st.ToString & " thread " & Thread.CurrentThread.ManagedThreadId)
-                AddHandler sm0.TagRead, Sub(x)
-                                            Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG tags " & String.Join(",", x))
-                                            f.BeginInvoke(Sub() Console.WriteLine(dump("aftertag")))
-                                        End Sub
                 WaitFor(Function() f.tsslReaderStatus.Text = "(( Scanning ))")
-                Console.WriteLine(dump("scanning"))
                 act(f)
-                Console.WriteLine(dump("end"))
                 Present()
                 f.btnCancel.PerformClick()
             End Sub)
@@ -208,13 +206,17 @@ Public Class AssetTests
         Settle()
     End Sub
 
+    ''' <summary>Presents a tag to frmEditAsset until `loaded` holds and its reader has stopped after the read.</summary>
+    Private Sub Scan(f As frmEditAsset, tid As String, loaded As Func(Of Boolean))
+        Present(tid)
+        WaitFor(Function() loaded() AndAlso f.tsslReaderStatus.Text = "On-Line")
+    End Sub
+
     <Test>
     Public Sub TagInitialization_RegistersTheScannedTagsAsset_AndSavesAnEdit()
         Dim shown As New List(Of String)
         EditAsset(Sub(f)
-                      Present(Tid(1))
-                      WaitFor(Function() f.txtTagID.Text = Tid(1))
-                      Console.WriteLine(Now.ToString("HH:mm:ss.fff") & " DBG waited [" & f.txtTagID.Text & "]")
+                      Scan(f, Tid(1), Function() f.txtTagID.Text = Tid(1))
                       f.txtToolID.Text = Id(1)
                       f.txtDescription.Text = "Torque wrench"
                       f.txtSerialNumber.Text = "SN-1"
@@ -228,7 +230,7 @@ Public Class AssetTests
                       f.btnSave.PerformClick()
                       shown.Add(f.lblMessage.Text)
                       ' Scanning is back on and the tag is still in the field: the asset comes back.
-                      WaitFor(Function() f.txtToolID.Text = Id(1))
+                      Scan(f, Tid(1), Function() f.txtToolID.Text = Id(1))
                       shown.Add(f.txtDescription.Text)
                       Present()
                       f.txtNotes.Text = "Recalibrated"
@@ -243,7 +245,6 @@ Public Class AssetTests
         CollectionAssert.AreEqual({"I"}, Rows("SELECT CurrentStatus FROM ToolStatus WHERE ToolID = @p0", Id(1)))
         CollectionAssert.AreEqual({"T|" & Id(1)}, Rows("SELECT AssetType, AssetId FROM TagAssoc WHERE TagId = @p0", Tid(1)))
         Assert.IsTrue(WaitFor(Function() Main.tsslReaderStatus.Text = "(( Scanning ))"), "the main window's reader is back")
-        Exec("DELETE FROM TagAssoc WHERE AssetId = @p0; DELETE FROM ToolStatus WHERE ToolID = @p0; DELETE FROM Tools WHERE ToolID = @p0", Id(1))
     End Sub
 
     <Test>
@@ -254,8 +255,7 @@ Public Class AssetTests
                                      f.btnSave.PerformClick()
                                  End Sub
                       save(AddressOf Application.DoEvents)
-                      Present(Tid(1))
-                      WaitFor(Function() f.txtTagID.Text = Tid(1))
+                      Scan(f, Tid(1), Function() f.txtTagID.Text = Tid(1))
                       save(AddressOf Application.DoEvents)
                       save(Sub() f.txtToolID.Text = Id(2))
                       save(Sub() f.txtSerialNumber.Text = "SN-1")
@@ -279,8 +279,7 @@ Public Class AssetTests
                            End Sub)
                       ' A loaded asset renamed onto another's ID.
                       f.btnCancelTrans.PerformClick()
-                      Present(Tid(2))
-                      WaitFor(Function() f.txtToolID.Text = Id(2))
+                      Scan(f, Tid(2), Function() f.txtToolID.Text = Id(2))
                       save(Sub() f.txtToolID.Text = Id(3))
                   End Sub)
 
