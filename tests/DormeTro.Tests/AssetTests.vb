@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
@@ -87,33 +86,6 @@ Public Class AssetTests
         Exec("DELETE FROM Zones WHERE Zone = @p0; DELETE FROM DeviceTypes WHERE DeviceType = @p1", Zone, DevType)
     End Sub
 
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ''' <summary>The rows of a query, each as its columns' text (dates as yyyy-MM-dd) joined by "|".</summary>
-    Private Shared Function Rows(sql As String, ParamArray values() As Object) As List(Of String)
-        Dim result As New List(Of String)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            Using r = cmd.ExecuteReader()
-                While r.Read()
-                    result.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) If(TypeOf r(i) Is Date, CDate(r(i)).ToString("yyyy-MM-dd"), r(i).ToString()))))
-                End While
-            End Using
-        End Using
-        Return result
-    End Function
-
     Private Shared Sub Tool(n As Integer, description As String, status As String)
         Exec("INSERT INTO Tools (ToolID, Description, SerialNumber, Category, BaseLocation, Cost, InServiceDate, OutServiceDate, RecordLastUpdated, DedicatedUse, ToolRemoved, VScanOnChkOut, VScanOnChkIn, Consumable, " &
              "LastMaintDate, MaintDueDate, MaintInterval, MaintIntervalUnit, Disposition) VALUES (@p0, @p1, @p2, @p3, @p4, 10, @p5, '1900-01-01', @p5, 0, 0, 0, 0, 0, @p5, @p6, 6, 'Months', 4)",
@@ -127,16 +99,6 @@ Public Class AssetTests
     Private Sub Present(ParamArray tids() As String)
         File.WriteAllText(Field, String.Join(vbLf, tids) & vbLf)
     End Sub
-
-    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
-        Dim until = Now.AddSeconds(seconds)
-        Do Until condition()
-            If Now > until Then Return False
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return True
-    End Function
 
     ''' <summary>The user's pause after a dialog: the reader's answers to the last commands arrive.</summary>
     Private Shared Sub Settle()

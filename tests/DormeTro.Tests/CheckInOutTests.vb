@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection
 Imports System.Threading
@@ -118,43 +117,6 @@ Public Class CheckInOutTests
             End If
         Next
     End Sub
-
-    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
-        Dim until = Now.AddSeconds(seconds)
-        Do Until condition()
-            If Now > until Then Return False
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return True
-    End Function
-
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    ''' <summary>The rows of a query, each as its values' text joined by "|".</summary>
-    Private Shared Function Rows(sql As String, ParamArray values() As Object) As List(Of String)
-        Dim list As New List(Of String)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            Using r = cmd.ExecuteReader()
-                While r.Read()
-                    list.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(i) Convert.ToString(r(i)).Trim())))
-                End While
-            End Using
-        End Using
-        Return list
-    End Function
 
     ''' <summary>The ID of this run's tool n, and the TID of its tag.</summary>
     Private Shared Function T(n As Integer) As String

@@ -82,30 +82,10 @@ Public Class MailSoundTests
         Next
     End Sub
 
-    Private Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
-        Dim until = Now.AddSeconds(20)
-        Do Until condition()
-            If Now > until Then Return False
-            Application.DoEvents()
-            Thread.Sleep(50)
-        Loop
-        Return True
-    End Function
-
     ' The stored message holding the given text, or Nothing.
     Private Function Stored(part As String) As String
         Return Directory.GetFiles(MailDir, "*.eml").Select(Function(f) File.ReadAllText(f)).FirstOrDefault(Function(m) m.Contains(part))
     End Function
-
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
 
     <Test>
     Public Sub SetupSendTestEmail_StoresTheMessageAsConfigured_AndSaysItWasSent()

@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.IO
 Imports System.Reflection
 Imports System.Runtime.ExceptionServices
@@ -111,32 +110,6 @@ Public Class ReferenceDataTests
         Assert.IsNull(ScriptFor, "the dialog did not open")
         If ScriptError IsNot Nothing Then ExceptionDispatchInfo.Capture(ScriptError).Throw()
     End Sub
-
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
-    End Sub
-
-    Private Shared Function Rows(sql As String, ParamArray values() As Object) As List(Of String)
-        Dim result As New List(Of String)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            Using r = cmd.ExecuteReader()
-                While r.Read()
-                    result.Add(String.Join("|", Enumerable.Range(0, r.FieldCount).Select(Function(c) CStr(r(c)))))
-                End While
-            End Using
-        End Using
-        Return result
-    End Function
 
     Private Shared Sub Pick(list As ListBox, name As String)
         list.SelectedItem = name

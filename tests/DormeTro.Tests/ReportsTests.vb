@@ -1,4 +1,3 @@
-Imports System.Data.SqlClient
 Imports System.Threading
 Imports NUnit.Framework
 Imports DevExpress.XtraReports.UI
@@ -55,16 +54,6 @@ Public Class ReportsTests
         Exec("DELETE FROM ActivityLog WHERE ToolID LIKE 'RPT-%'; DELETE FROM TagAssoc WHERE AssetId LIKE 'RPT-%'")
         Exec("DELETE FROM ToolStatus WHERE ToolID LIKE 'RPT-%'; DELETE FROM Tools WHERE ToolID LIKE 'RPT-%'")
         Exec("DELETE FROM Employees WHERE EmployeeId IN ('R901', 'R902'); DELETE FROM DeviceTypes WHERE DeviceType LIKE 'RPTType%'; DELETE FROM Zones WHERE Zone LIKE 'RPTZ%'")
-    End Sub
-
-    Private Shared Sub Exec(sql As String, ParamArray values() As Object)
-        Using cn As New SqlConnection(App.Configuration.SQLConnectionString), cmd As New SqlCommand(sql, cn)
-            For i = 0 To values.Length - 1
-                cmd.Parameters.AddWithValue("@p" & i, values(i))
-            Next
-            cn.Open()
-            cmd.ExecuteNonQuery()
-        End Using
     End Sub
 
     Private Shared Sub Tool(id As String, zone As String, type As String, consumable As Integer, dueInDays As Integer, status As String, employee As String)

@@ -100,16 +100,6 @@ Public Class SessionTests
         Return Query("SELECT UserID, ActionCode FROM UserActivity WHERE UserActivityID > @p0 AND UserID LIKE 'S9%' ORDER BY UserActivityID", Mark)
     End Function
 
-    Private Shared Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
-        Dim until = Now.AddSeconds(seconds)
-        Do Until condition()
-            If Now > until Then Return False
-            Application.DoEvents()
-            Thread.Sleep(20)
-        Loop
-        Return True
-    End Function
-
     ' A snapshot of Application.OpenForms, taken again when the splash's thread changed it meanwhile.
     Private Shared Function OpenForms() As List(Of Form)
         Do

@@ -29,22 +29,14 @@ Public Class StartTests
         Dismisser.Start()
         Main = Global.DormeTro.My.MyProject.Forms.frmMain
         Main.Show()
-        Dim Until As Date = Now.AddSeconds(60)
         ' The splash runs on bwSplashy for about five seconds; the start is over when it is gone too.
-        While (Main.tsslReaderStatus.Text <> "(( Scanning ))" OrElse Main.bwSplashy.IsBusy) AndAlso Now < Until
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
+        WaitFor(Function() Main.tsslReaderStatus.Text = "(( Scanning ))" AndAlso Not Main.bwSplashy.IsBusy, 60)
     End Sub
 
     <OneTimeTearDown>
     Public Sub StopMain()
         Main.Close()
-        Dim Until As Date = Now.AddSeconds(3)
-        While Now < Until
-            Application.DoEvents()
-            Thread.Sleep(20)
-        End While
+        WaitFor(Function() False, 3)
         Dismisser.Dispose()
         If Not Reader.HasExited Then Reader.Kill()
     End Sub
