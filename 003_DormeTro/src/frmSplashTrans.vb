@@ -18,6 +18,10 @@ Public Class frmSplashTrans
             'it still works properly
             minimizeRate = False     'don't change...
             Me.Visible = True
+            ' The designer enables the timer before this thread has a window, which under Mono
+            ' leaves it without ticks; started again here, it ticks on this form's thread.
+            TimerSplash.Stop()
+            TimerSplash.Start()
             If My.Application.Info.Title <> "" Then
                 lblname.Text = My.Application.Info.Title
             Else

@@ -29,13 +29,13 @@ Public Class ReportsTests
         Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES ('R901', 'Smith', 'Ann', 0, 1)")
         Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES ('R902', 'Jones', 'Bob', 0, 1)")
         ' RPT-1 is out with Ann, RPT-2 is a consumable, RPT-3 is in the other zone; maintenance is due
-        ' in 10, 60 and 5 days.
+        ' in 10, 60 and 5 days. RPT-1 was out once before and returned (check-in turns 'O' into 'I').
         Tool("RPT-1", "RPTZ1", "RPTType", 0, 10, "O", "R901")
         Tool("RPT-2", "RPTZ1", "RPTType2", 1, 60, "I", "")
         Tool("RPT-3", "RPTZ2", "RPTType", 0, 5, "I", "")
         Exec("INSERT INTO TagAssoc (TagId, AssetType, AssetId) VALUES ('E2RPT1', 'T', 'RPT-1')")
         Activity("O", "RPT-1", "RPTZ1", "R901", "Ann", "Smith", Today.AddDays(-1).AddHours(9), 1)
-        Activity("O", "RPT-1", "RPTZ1", "R901", "Ann", "Smith", Today.AddDays(-30), 0)
+        Activity("I", "RPT-1", "RPTZ1", "R901", "Ann", "Smith", Today.AddDays(-30), 0)
         Activity("O", "RPT-3", "RPTZ2", "R902", "Bob", "Jones", Today.AddDays(-2).AddHours(8), 0)
         Activity("E", "RPT-2", "RPTZ1", "R902", "Bob", "Jones", Today.AddDays(-1).AddHours(11), 9)
         Activity("S", "RPT-3", "RPTZ2", "R901", "Ann", "Smith", Today.AddDays(-3), 8)

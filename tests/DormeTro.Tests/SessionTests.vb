@@ -313,20 +313,33 @@ Public Class SessionTests
     End Sub
 
     <Test, Order(9)>
-    Public Sub About_ShowsTheSplashWithTitleAndVersion_AndAClickClosesIt()
+    Public Sub About_ShowsTheSplashWithTitleAndVersion_WhichClosesByItselfOrAtAClick()
         Dim asm = GetType(frmMain).Assembly
-        Main.AboutToolStripMenuItem.PerformClick()
-        Dim splash As frmSplashTrans = Nothing
-        Assert.IsTrue(WaitFor(Function()
-                                  splash = OpenForms().OfType(Of frmSplashTrans).FirstOrDefault()
-                                  Return splash IsNot Nothing AndAlso Not splash.lblVersion.Text.Contains("{0}")
-                              End Function), "no splash")
+        Dim about = Function()
+                        Dim shown As frmSplashTrans = Nothing
+                        Main.AboutToolStripMenuItem.PerformClick()
+                        Assert.IsTrue(WaitFor(Function()
+                                                  shown = OpenForms().OfType(Of frmSplashTrans).FirstOrDefault()
+                                                  Return shown IsNot Nothing AndAlso Not shown.lblVersion.Text.Contains("{0}")
+                                              End Function), "no splash")
+                        Return shown
+                    End Function
+        Dim splash = about()
         Assert.AreEqual(asm.GetCustomAttribute(Of AssemblyTitleAttribute)().Title, splash.lblname.Text)
         Assert.AreEqual("Version " & asm.GetName().Version.ToString(), splash.lblVersion.Text)
-        Dim shown = Now
+        Dim brightest = 0.0
+        Assert.IsTrue(WaitFor(Function()
+                                  brightest = Math.Max(brightest, splash.Opacity)
+                                  Return Not Main.bwSplashy.IsBusy
+                              End Function, 15), "the splash did not close by itself")
+        Assert.Greater(brightest, 0.9, "it fades in")
+        Assert.IsFalse(OpenForms().OfType(Of frmSplashTrans).Any())
+
+        splash = about()
+        Dim clicked = Now
         splash.BeginInvoke(Sub() GetType(Control).GetMethod("OnClick", NonPublic).Invoke(splash, {EventArgs.Empty}))
         Assert.IsTrue(WaitFor(Function() Not Main.bwSplashy.IsBusy, 5))
-        Assert.Less((Now - shown).TotalSeconds, 2, "closed by the click, not by the fade")
+        Assert.Less((Now - clicked).TotalSeconds, 2, "closed by the click, not by the fade")
         Assert.IsFalse(OpenForms().OfType(Of frmSplashTrans).Any())
     End Sub
 

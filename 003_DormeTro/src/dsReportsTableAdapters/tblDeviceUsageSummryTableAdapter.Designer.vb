@@ -151,7 +151,7 @@ Namespace dsReportsTableAdapters
             Me._commandCollection(0).Connection = Me.Connection
             Me._commandCollection(0).CommandText = "SELECT Act.Zone, Tools.Category, Act.ToolID, Tools.Description, COUNT(Act.EntryI"& _ 
                 "D) as TimesCheckedOut, MAX(Act.DateOUT) as LastCheckedOut  FROM   ActivityLog as"& _ 
-                " Act JOIN Tools on Act.ToolID = Tools.ToolId  WHERE Act.ActionCode = 'O' and (Ac"& _ 
+                " Act JOIN Tools on Act.ToolID = Tools.ToolId  WHERE Act.ActionCode IN ('O', 'I') and (Ac"& _ 
                 "t.Zone = @Zone or @Zone = '') and (Tools.Category = @DeviceType or @DeviceType ="& _ 
                 " '') GROUP BY Act.Zone, Tools.Category, Act.ToolID, Tools.Description ORDER BY A"& _ 
                 "ct.Zone, Tools.Category, Act.ToolID"
