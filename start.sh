@@ -7,6 +7,7 @@
 #   bash start.sh            field file: $READER_FIELD, default /tmp/dormetro-field.txt
 set -uo pipefail
 cd "$(dirname "$0")"
+root=$PWD
 export MONO_IOMAP=all
 
 dotnet build 003_DormeTro/src/DormeTro.vbproj -nologo -v q -clp:ErrorsOnly || exit 1
@@ -17,7 +18,7 @@ field=${READER_FIELD:-/tmp/dormetro-field.txt}
 touch "$field"
 dotnet stubs/LLRPReader/bin/Debug/net10.0/LLRPReader.dll "$field" 5084 > /tmp/dormetro-reader.log 2>&1 &
 reader=$!
-trap 'kill $reader 2>/dev/null; stubs/services.sh stop' EXIT
+trap 'kill $reader 2>/dev/null; "$root/stubs/services.sh" stop' EXIT
 
 cd 003_DormeTro/src/bin/Debug/net48
 if [ -n "${DISPLAY:-}" ]; then
