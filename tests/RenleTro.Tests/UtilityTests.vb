@@ -150,6 +150,23 @@ Public Class UtilityTests
         Assert.AreEqual(10, Q.Dequeue(0))
     End Sub
 
+    <Test>
+    Public Sub BlockingQueue_ClearLeavesAnEmptyQueue()
+        Dim Q As New BlockingQueue(Of Integer)(3)
+        Q.Enqueue(1)
+        Q.Enqueue(2)
+        Q.Enqueue(3)
+        Q.Dequeue()
+        Q.Dequeue()
+        Q.Clear()
+        ' A timed dequeue runs its timeout down (on a worker, so a spinning one cannot hang the run).
+        Dim Timed = Tasks.Task.Run(Function() Q.TryDequeue(Nothing, 100))
+        Assert.IsTrue(Timed.Wait(2000), "the timed dequeue did not time out")
+        Assert.IsFalse(Timed.Result)
+        Q.Enqueue(4, 0)
+        Assert.AreEqual(4, Q.Dequeue(0))
+    End Sub
+
     Private Shared Sub RunLater(ByVal Action As Action)
         Dim T As New Thread(Sub()
                                 Thread.Sleep(200)

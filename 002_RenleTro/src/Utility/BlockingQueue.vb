@@ -303,6 +303,9 @@ Public Class BlockingQueue(Of T)
         For i As Integer = 0 To mBuffer.Length - 1
             mBuffer(i) = Nothing
         Next
+        ' As an empty queue: nothing to wait for on dequeue, room on enqueue.
+        mWaitDequeue.Reset()
+        mWaitEnqueue.Set()
     End Sub
 
     ''' <summary>
