@@ -149,7 +149,7 @@ Friend Class BigMessageBoxDialog
             Case MessageBoxButtons.AbortRetryIgnore
                 result.Add(DialogResult.Abort)
                 result.Add(DialogResult.Retry)
-                result.Add(DialogResult.Cancel)
+                result.Add(DialogResult.Ignore)
 
             Case MessageBoxButtons.OK
                 result.Add(DialogResult.OK)

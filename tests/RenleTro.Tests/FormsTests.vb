@@ -57,9 +57,10 @@ Public Class FormsTests
         End Using
     End Sub
 
-    <Test>
-    Public Sub BigMessageBox_ShowsButtonsFromTheRightAndReturnsTheDefaultButtonsAnswer()
-        ' frmSetup asks "Cart Id is blank!  Continue?" and goes on only on Yes.
+    ' frmSetup asks "Cart Id is blank!  Continue?" and goes on only on Yes.
+    <TestCase(MessageBoxButtons.YesNo, MessageBoxDefaultButton.Button2, "-|&Yes|&No", DialogResult.No)>
+    <TestCase(MessageBoxButtons.AbortRetryIgnore, MessageBoxDefaultButton.Button3, "&Abort|&Retry|&Ignore", DialogResult.Ignore)>
+    Public Sub BigMessageBox_ShowsButtonsFromTheRightAndReturnsTheDefaultButtonsAnswer(buttons As MessageBoxButtons, defaultButton As MessageBoxDefaultButton, expectedButtons As String, expected As DialogResult)
         Dim Found As Form = Nothing
         Dim Icon As String = Nothing
         Dim Shown As String = Nothing
@@ -82,12 +83,12 @@ Public Class FormsTests
                            End Sub
         T.Start()
         Dim Result As DialogResult = BigMessageBox.Show("Cart Id is blank!  Continue?", "Warning...",
-            MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
+            buttons, MessageBoxIcon.Exclamation, defaultButton)
         T.Dispose()
 
         Assert.IsNotNull(Found, "dialog not shown")
-        Assert.AreEqual("-|&Yes|&No", Shown)
-        Assert.AreEqual(DialogResult.No, Result)
+        Assert.AreEqual(expectedButtons, Shown)
+        Assert.AreEqual(expected, Result)
         Assert.AreEqual("2 of 4 at " & New Size(48, 48).ToString(), Icon)
     End Sub
 End Class
