@@ -17,6 +17,9 @@ Public Class frmSplashTrans
             'reopen the splash, this will make sure
             'it still works properly
             minimizeRate = False     'don't change...
+            ' Under Mono the form already counts as visible while Load runs and is only put on
+            ' screen after Load returns, so it is hidden first for this line to show it now.
+            Me.Visible = False
             Me.Visible = True
             ' The designer enables the timer before this thread has a window, which under Mono
             ' leaves it without ticks; started again here, it ticks on this form's thread.
