@@ -114,13 +114,7 @@ Public Class AssetTests
     ' any other modal window is a message box: its text is recorded and it is answered by Answer.
     ' A dialog open 60 s is closed.
     Private Sub Pump_Tick(sender As Object, e As EventArgs) Handles Pump.Tick
-        Dim open As List(Of Form)
-        Try
-            open = Application.OpenForms.Cast(Of Form).ToList()
-        Catch ex As InvalidOperationException
-            Return ' the splash's thread changed the list meanwhile
-        End Try
-        For Each w In open.Where(Function(f) f.Modal)
+        For Each w In OpenForms().Where(Function(f) f.Modal)
             If Started.ContainsKey(w) Then
                 If Now > Started(w).AddSeconds(60) Then
                     Seen.Add("timeout: " & w.Text)

@@ -93,13 +93,7 @@ Public Class CheckInOutTests
     ' Badge dialog: types the badge and presses OK (Cancel when Badge is Nothing). Input box: types
     ' the next reply and presses OK. Message box: records its text and presses Yes.
     Private Sub Answerer_Tick(sender As Object, e As EventArgs) Handles Answerer.Tick
-        Dim open As List(Of Form)
-        Try
-            open = Application.OpenForms.Cast(Of Form).ToList()
-        Catch ex As Exception
-            Return ' the splash's thread changed the list meanwhile; the next tick looks again
-        End Try
-        For Each w As Form In open
+        For Each w As Form In OpenForms()
             If Not w.Modal OrElse Not w.Visible Then Continue For
             If TypeOf w Is frmReadBadge Then
                 Dim b = DirectCast(w, frmReadBadge)

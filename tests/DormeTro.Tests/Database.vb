@@ -33,6 +33,16 @@ Friend Module Database
         Return result
     End Function
 
+    ''' <summary>A snapshot of Application.OpenForms, taken again when the splash's thread changed it meanwhile.</summary>
+    Friend Function OpenForms() As List(Of Form)
+        Do
+            Try
+                Return Application.OpenForms.Cast(Of Form).ToList()
+            Catch ex As InvalidOperationException
+            End Try
+        Loop
+    End Function
+
     ''' <summary>Pumps messages until the condition holds (True) or the seconds are up (False).</summary>
     Friend Function WaitFor(condition As Func(Of Boolean), Optional seconds As Integer = 20) As Boolean
         Dim until = Now.AddSeconds(seconds)

@@ -100,16 +100,6 @@ Public Class SessionTests
         Return Query("SELECT UserID, ActionCode FROM UserActivity WHERE UserActivityID > @p0 AND UserID LIKE 'S9%' ORDER BY UserActivityID", Mark)
     End Function
 
-    ' A snapshot of Application.OpenForms, taken again when the splash's thread changed it meanwhile.
-    Private Shared Function OpenForms() As List(Of Form)
-        Do
-            Try
-                Return Application.OpenForms.Cast(Of Form).ToList()
-            Catch ex As InvalidOperationException
-            End Try
-        Loop
-    End Function
-
     ' The newest modal window gets the next answer once (again after another window was answered, as
     ' frmReadBadge stays open after a refused badge); with no answer left it is cancelled. The answer
     ' runs after this tick returns, so the timer goes on ticking in any dialog the answer opens.

@@ -43,13 +43,7 @@ Public Class StartTests
 
     ' Any modal window that is not frmReadBadge is recorded and closed, so a message cannot hang the run.
     Private Sub Dismisser_Tick(sender As Object, e As EventArgs) Handles Dismisser.Tick
-        Dim Open As List(Of Form)
-        Try
-            Open = Application.OpenForms.Cast(Of Form).ToList()
-        Catch ex As InvalidOperationException
-            Return ' the splash's thread changed the list meanwhile; the next tick looks again
-        End Try
-        For Each w As Form In Open
+        For Each w As Form In OpenForms()
             If w.Modal AndAlso TypeOf w IsNot frmReadBadge Then
                 Seen.Add(w.Text)
                 w.DialogResult = DialogResult.No
