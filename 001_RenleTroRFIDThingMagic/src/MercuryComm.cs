@@ -1112,9 +1112,8 @@ namespace RenleTro.RFID.ThingMagic
     
             Cmd.SetData(TxMsg.Data);
     
-            // The default 2500 ms wait is used regardless of Timeout_ms, unlike the simpler search
-            // above.
-            if(TxCmdRxRsp(Cmd, ref Rsp))
+            // As in the simpler search above, the host waits one second longer than Timeout_ms.
+            if(TxCmdRxRsp(Cmd, ref Rsp, checked(Timeout_ms + 1000)))
             {
                 if(Rsp != null)
                 {
@@ -1183,7 +1182,7 @@ namespace RenleTro.RFID.ThingMagic
     
             Cmd.SetData(TxMsg.Data);
     
-            if(TxCmdRxRsp(Cmd, ref Rsp))
+            if(TxCmdRxRsp(Cmd, ref Rsp, checked(Timeout_ms + 1000)))
             {
                 if(Rsp != null)
                 {
@@ -1240,7 +1239,7 @@ namespace RenleTro.RFID.ThingMagic
     
             Cmd.SetData(TxBuf.Data);
     
-            if(TxCmdRxRsp(Cmd, ref Rsp))
+            if(TxCmdRxRsp(Cmd, ref Rsp, checked(Timeout_ms + 1000)))
             {
                 if(Rsp != null)
                 {
@@ -1465,8 +1464,7 @@ namespace RenleTro.RFID.ThingMagic
     
             Cmd.SetData(TxBuf.Data);
     
-            // The default 2500 ms host wait is used regardless of Timeout_ms.
-            if(TxCmdRxRsp(Cmd, ref Rsp))
+            if(TxCmdRxRsp(Cmd, ref Rsp, checked(Timeout_ms + 1000)))
             {
                 bRes = (Rsp.Status == 0);
             }
@@ -1619,7 +1617,7 @@ namespace RenleTro.RFID.ThingMagic
     
             Cmd.SetData(TxBuf.Data);
     
-            if(TxCmdRxRsp(Cmd, ref Rsp))
+            if(TxCmdRxRsp(Cmd, ref Rsp, checked(Timeout_ms + 1000)))
             {
                 bRes = (Rsp.Status == 0);
             }
@@ -1932,6 +1930,7 @@ namespace RenleTro.RFID.ThingMagic
             // false.
             if(bRes)
             {
+                this.mCurrentRegion = Region;
                 short TempdBm = 0;
                 // Update Regional TX Power cache
                 bRes = GetReadTxPower(ref TempdBm, ref this.mMaxTxPower_cdBm, ref this.mMinTxPower_cdBm);

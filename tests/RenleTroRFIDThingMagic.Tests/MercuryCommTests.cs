@@ -103,8 +103,9 @@ namespace RenleTro.RFID.ThingMagic.Tests
             }
         }
 
-        [Test]
-        public void ReadsTagsWithTidFromFieldOfTwo()
+        // A search longer than the host's default 2500 ms wait still gets its reply.
+        [TestCase((ushort)200), TestCase((ushort)3000)]
+        public void ReadsTagsWithTidFromFieldOfTwo(ushort timeout)
         {
             using (var rdr = new StandIn(Field))
             using (var mc = rdr.Connect())
@@ -112,7 +113,7 @@ namespace RenleTro.RFID.ThingMagic.Tests
                 byte count = 0;
                 var tags = new List<RFIDTag>();
                 Assert.That(mc.ClearTagBuffer(), Is.True);
-                Assert.That(mc.ReadTagMultipleWithData(AntennaSelection.Default, MemoryBank.TID, 0, 6, 200, ref count), Is.True);
+                Assert.That(mc.ReadTagMultipleWithData(AntennaSelection.Default, MemoryBank.TID, 0, 6, timeout, ref count), Is.True);
                 Assert.That(count, Is.EqualTo(2));
                 Assert.That(mc.GetTagsInBuffer(MetaDataFlags.PROTOCOL | MetaDataFlags.TagData, ref tags), Is.True);
 
