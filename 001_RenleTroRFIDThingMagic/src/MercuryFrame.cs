@@ -93,11 +93,11 @@ namespace RenleTro.RFID.ThingMagic
             {
                 if (mStatusAvailable)
                 {
-                    return checked((byte)(MIN_REPLY_PACKET_LEN + mData.Length + 2));
+                    return checked((byte)(MIN_REPLY_PACKET_LEN + mData.Length));
                 }
                 else
                 {
-                    return checked((byte)(MIN_PACKET_LEN + mData.Length + 2));
+                    return checked((byte)(MIN_PACKET_LEN + mData.Length));
                 }
             }
         }
@@ -230,9 +230,15 @@ namespace RenleTro.RFID.ThingMagic
             if (DataByteCount > (Input.Length - Input.Position - 2)) return null;
 
             Result.mData = Input.ReadBytes(DataByteCount);
-            // The CRC is read to advance past it but is never compared, so a corrupt frame is
-            // still accepted.
+            // The CRC covers everything between the header and the CRC itself. On a mismatch the
+            // header byte is dropped and parsing resyncs on the following 0xFF.
+            int BodyLength = (int)Input.Position - 1;
             ushort CRCValue = Input.ReadUInt16();
+            if (CRCValue != MercuryFrame.CalcCRC(Data, 1, BodyLength))
+            {
+                Data = ArrayEx.GetSubset(Data, 1, Data.Length - 1);
+                return Parse(ref Data, IsReply);
+            }
 
             int DataIndex = (int)(Input.Length - Input.Position);
             byte[] RemainingData = new byte[DataIndex];

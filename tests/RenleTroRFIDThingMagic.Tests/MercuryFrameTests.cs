@@ -47,6 +47,11 @@ namespace RenleTro.RFID.ThingMagic.Tests
             buf = Bytes("FF 03 71 00 00 01 02 03 39 FF");
             rsp = new MercuryRspFrame(MercuryFrame.Parse(ref buf));
             Assert.That(rsp.Data, Is.EqualTo(new byte[] { 1, 2, 3 }));
+
+            // A frame whose CRC does not match is dropped and the next frame in the buffer is read.
+            buf = Bytes("FF 01 0C 00 00 12 63 44 FF 00 09 00 00 15 E9");
+            rsp = new MercuryRspFrame(MercuryFrame.Parse(ref buf));
+            Assert.That(new object[] { rsp.Command, buf.Length }, Is.EqualTo(new object[] { (byte)0x09, 0 }));
         }
     }
 }
