@@ -89,7 +89,7 @@ namespace RenleTro.RFID.ThingMagic
                 case 4:
                     // EPC selects carry no address field; all others write the 32-bit address
                     // first.
-                    if (SelectOptions != SelectContents.SelectOnEPC) Result.Write(SelectAddress);
+                    if (((byte)SelectOptions & 0x7) != (byte)SelectContents.SelectOnEPC) Result.Write(SelectAddress);
                     if (SelectExtendedData)
                     {
                         Result.Write(SelectDataLength);

@@ -125,16 +125,17 @@ namespace RenleTro.RFID.ThingMagic.Tests
             }
         }
 
-        [Test]
-        public void WritesTagEpcAndReadsItBack()
+        [TestCase(false), TestCase(true)]
+        public void WritesTagEpcAndReadsItBack(bool invert)
         {
             using (var rdr = new StandIn(Field))
             using (var mc = rdr.Connect())
             {
                 Assert.That(Inventory(mc, MetaDataFlags.NONE).Count, Is.EqualTo(2));
 
-                // Select the second tag by its EPC; write PC and a new EPC from word 1 of the EPC bank.
-                var filter = new SelectFilter(SelectContents.SelectOnEPC, 0, 96, Bytes(Epc2));
+                // Select the second tag by its EPC, or as the one whose EPC is not the first's; write PC
+                // and a new EPC from word 1 of the EPC bank.
+                var filter = new SelectFilter(SelectContents.SelectOnEPC, invert, 0, 96, Bytes(invert ? Epc1 : Epc2));
                 var data = new ushort[] { 0x3000, 0x1111, 0x2222, 0x3333, 0x4444, 0x5555, 0x6666 };
                 Assert.That(mc.C1G2WriteMemoryBank(1, MemoryBank.EPC, 0, filter, data, 250), Is.True);
 
