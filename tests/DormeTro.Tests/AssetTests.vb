@@ -5,7 +5,7 @@ Imports NUnit.Framework
 Imports DormeTro
 
 ''' <summary>
-''' Asset administration (J15–J19) as a user runs it from the started main window: Menu ▸ Actions ▸
+''' Asset administration as a user runs it from the started main window: Menu ▸ Actions ▸
 ''' Tag Initialization (frmEditAsset), Send to/Retrn frm Maint. (frmWaitForBadgeTag, then
 ''' frmMarkItemAs) and Inventory (frmInventory). Tags are presented through the LLRP reader stand-in's
 ''' field file. A timer runs each dialog's script once the dialog has loaded, and records and answers
@@ -25,7 +25,7 @@ Public Class AssetTests
     Private ReadOnly Started As New Dictionary(Of Form, Date)
     Private Answer As Func(Of String, DialogResult)
 
-    ''' <summary>Tool n of this run: 1 is registered by J15, 2 and 3 are checked in, 4 is checked out.</summary>
+    ''' <summary>Tool n of this run: 1 is registered through Tag Initialization, 2 and 3 are checked in, 4 is checked out.</summary>
     Private Shared Function Id(n As Integer) As String
         Return "AST" & Key & "-" & n
     End Function

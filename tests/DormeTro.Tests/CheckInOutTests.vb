@@ -5,7 +5,7 @@ Imports NUnit.Framework
 Imports DormeTro
 
 ''' <summary>
-''' Tool movement (J7–J14) as a user runs it from the program's start: frmMain (the default instance)
+''' Tool movement as a user runs it from the program's start: frmMain (the default instance)
 ''' started against the SQL Server stand-in, the LLRP reader stand-in (a tag is presented by writing
 ''' its TID to the field file) and the SMTP stand-in (tests/run.sh starts it; its messages are read
 ''' from /var/lib/smtp-standin/mail). The station sits in its own zone; the tools, their tags, the
@@ -153,7 +153,7 @@ Public Class CheckInOutTests
         Return Main.lvCheckInOut.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToArray()
     End Function
 
-    ''' <summary>Check-out by device ID (J8) and Done: the way the other tests put a tool out.</summary>
+    ''' <summary>Check-out by device ID and Done: the way the other tests put a tool out.</summary>
     Private Sub CheckOutManually(ParamArray ids() As String)
         Main.btnCheckOutTools1.PerformClick()
         For Each id In ids

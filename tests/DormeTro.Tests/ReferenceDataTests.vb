@@ -8,7 +8,7 @@ Imports DormeTro
 Imports DormeTro.TorsaTiaCoreService
 
 ''' <summary>
-''' Reference data (J20–J23) and the database and reader settings (J25, J26). The editors open from
+''' Reference data and the database and reader settings. The editors open from
 ''' frmMain's Actions menu as modal dialogs; a timer runs each test's script inside the dialog and
 ''' answers the message boxes (Yes; text recorded in Seen), input boxes and badge dialogs (next entry
 ''' of Answers) it opens. frmSetup is shown and driven directly. Rows carry this run's Tag and are
@@ -134,7 +134,6 @@ Public Class ReferenceDataTests
         Return saved
     End Function
 
-    ' J20
     <Test>
     Public Sub EditRemarks_AddsAndRemovesRemarks_AndTheMenuReloadsTheList()
         Use(Of frmEditRemarks)(Main.EditRemarksToolStripMenuItem,
@@ -157,7 +156,6 @@ Public Class ReferenceDataTests
         CollectionAssert.DoesNotContain(Globals.AllRemarks, Remark & " A")
     End Sub
 
-    ' J21
     <Test>
     Public Sub EditDeviceTypes_AddsRenamesAndRemovesAType()
         Answers.Enqueue(DevType)
@@ -181,7 +179,7 @@ Public Class ReferenceDataTests
         Assert.IsFalse(Globals.AllDeviceTypes.Any(Function(d) d.DeviceType = DevType & "X"))
     End Sub
 
-    ' J22, and issue 3's zone added through the program and read back through TorsaTiaCoreService.
+    ' A zone added through the program and read back through TorsaTiaCoreService.
     <Test>
     Public Sub EditStorageAreas_AddsAZone_ThatTheCoreServiceReadsBack_ThenRenamesAndRemovesIt()
         Answers.Enqueue(Zone)
@@ -276,7 +274,7 @@ Public Class ReferenceDataTests
         Return Setup.lvEmployees.Items.Cast(Of ListViewItem)().SingleOrDefault(Function(i) DirectCast(i.Tag, EmployeeRecord).EmployeeId = id)
     End Function
 
-    ' J23: the Employees tab lists, adds (badge dialog, admin ID, names), saves names and flags,
+    ' The Employees tab lists, adds (badge dialog, admin ID, names), saves names and flags,
     ' gives a new ID and deletes.
     <Test>
     Public Sub EmployeesTab_ListsAddsSavesChangesIdAndDeletes()
@@ -311,7 +309,7 @@ Public Class ReferenceDataTests
                                    "Are you sure you want to remove employee Anna " & LastName & "?"}, Seen)
     End Sub
 
-    ' J23's refusals: save and save ID with nobody picked, and a new ID that another employee has.
+    ' The Employees tab's refusals: save and save ID with nobody picked, and a new ID that another employee has.
     <Test>
     Public Sub EmployeesTab_RefusesUnpickedSaves_AndAnIdInUse()
         Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES (@p0, @p1, 'Bob', 0, 1)", EmpId, LastName)
@@ -328,7 +326,7 @@ Public Class ReferenceDataTests
         CollectionAssert.AreEqual({"Default"}, Rows("SELECT FirstName FROM Employees WHERE EmployeeId = '0'"))
     End Sub
 
-    ' J25: the test button saves the database fields and connects to the stand-in; a wrong
+    ' The test button saves the database fields and connects to the stand-in; a wrong
     ' password is saved too and the server's refusal is shown.
     <Test>
     Public Sub DatabaseTab_TestConnects_AndShowsTheRefusalOfAWrongPassword()
@@ -346,7 +344,7 @@ Public Class ReferenceDataTests
         StringAssert.EndsWith(";Password=not-the-password", saved.SQLConnectionString)
     End Sub
 
-    ' J26: Impinj address, antennas, powers and sensitivities (unlisted values saved as 15 / -70),
+    ' Impinj address, antennas, powers and sensitivities (unlisted values saved as 15 / -70),
     ' then the RG900 with its serial number and power.
     <Test>
     Public Sub ReadersTab_SavesImpinjAntennas_ThenTheRG900()

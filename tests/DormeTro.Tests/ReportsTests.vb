@@ -4,7 +4,7 @@ Imports DevExpress.XtraReports.UI
 Imports DormeTro
 
 ''' <summary>
-''' Reports (Menu ▸ Reports, J29–J38): each frmDXReports button opens its form, the form's own button
+''' Reports (Menu ▸ Reports): each frmDXReports button opens its form, the form's own button
 ''' fills dsReports through the table adapters from the SQL Server stand-in, and the preview shows
 ''' the rows. A timer closes each modal window it finds; XtraReport.LastPreview keeps what the preview showed.
 ''' Only the rows this fixture inserts are checked (zones RPTZ1/RPTZ2, devices RPT-*).

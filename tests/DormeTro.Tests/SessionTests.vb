@@ -9,7 +9,7 @@ Imports DormeTro
 Imports DormeTro.TorsaTiaCoreService
 
 ''' <summary>
-''' Session and station jobs (J2–J6) and the timer/reader-driven ones (J40–J42) of the running program:
+''' Session and station jobs and the timer/reader-driven ones of the running program:
 ''' frmMain, the default instance, is started as in StartTests against the SQL Server stand-in and the
 ''' LLRP reader stand-in, and each test works it through its menus, labels and dialogs. A timer answers
 ''' the modal windows (frmReadBadge, MsgBox, InputBox, frmZoneSelect) from a queue, in order, and records

@@ -7,7 +7,7 @@ Imports NUnit.Framework
 Imports DormeTro
 
 ''' <summary>
-''' The program's start (J1): frmMain, the default form instance the application framework makes its
+''' The program's start: frmMain, the default form instance the application framework makes its
 ''' main form, loads against this machine's stand-ins: the SQL Server stand-in (tests/services.sh put
 ''' its settings in place) and the LLRP reader stand-in started here with an empty field.
 ''' </summary>
