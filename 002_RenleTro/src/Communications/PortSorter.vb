@@ -17,6 +17,9 @@ Namespace Communications
             Dim com2 As String = CStr(y)
             ' Names other than COM followed by one to three digits sort after valid port names.
             If Not Regex.IsMatch(com1, COMPORT_PATTERN) Then
+                If Not Regex.IsMatch(com2, COMPORT_PATTERN) Then
+                    Return String.CompareOrdinal(com1, com2)
+                End If
                 Return 1
             End If
             If Not Regex.IsMatch(com2, COMPORT_PATTERN) Then
