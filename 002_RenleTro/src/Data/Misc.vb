@@ -87,7 +87,7 @@ Namespace Data
 
                     Prm.SourceColumn = SrcColumnName
                     Prm.ParameterName = DstColumnName
-                    If TypeOf Column("DataType") Is Date Then Prm.DbType = DbType.DateTime
+                    If Column("DataType") Is GetType(Date) Then Prm.DbType = DbType.DateTime
                     If CStr(Column("DataTypeName")) = "image" Then Prm.DbType = DbType.Binary
                     DstCommand.Parameters.Add(Prm)
 
