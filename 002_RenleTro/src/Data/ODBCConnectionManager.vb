@@ -98,6 +98,7 @@ Namespace Data
                     Try
 
                         nExecCount += 1
+                        bReexecute = False
 
                         ' Create a new Odbc command object.
                         Dim OdbcCmd As OdbcCommand
@@ -112,7 +113,7 @@ Namespace Data
                     Catch ex As OdbcException
 
                         ' nExecCount < 2 limits the command to one retry.
-                        If ex.ErrorCode = 1205 And nExecCount < 2 Then
+                        If ex.Errors.Count > 0 AndAlso ex.Errors(0).NativeError = 1205 AndAlso nExecCount < 2 Then
 
                             ' Deadlock error; sleep for a short time and try again.
                             Thread.Sleep(New Random().Next(200, 500))
@@ -157,6 +158,7 @@ Namespace Data
                     Try
 
                         nExecCount += 1
+                        bReexecute = False
 
                         ' Set the SQL command text.
                         OdbcCmd.CommandText = CmdText
@@ -166,7 +168,7 @@ Namespace Data
 
                     Catch ex As OdbcException
 
-                        If ex.ErrorCode = 1205 And nExecCount < 2 Then
+                        If ex.Errors.Count > 0 AndAlso ex.Errors(0).NativeError = 1205 AndAlso nExecCount < 2 Then
 
                             ' Deadlock error; sleep for a short time and try again.
                             Thread.Sleep(New Random().Next(200, 500))
