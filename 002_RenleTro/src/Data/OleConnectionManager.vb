@@ -24,6 +24,13 @@ Public MustInherit Class OleConnectionManager
     Protected Sub New()
     End Sub
 
+    Private Shared Function IsDeadlock(ByVal ex As OleDbException) As Boolean
+        For Each OleError As OleDbError In ex.Errors
+            If OleError.NativeError = 1205 Then Return True
+        Next
+        Return False
+    End Function
+
 #End Region 'Private Methods
 
 #Region " Public Methods "
@@ -97,7 +104,7 @@ Public MustInherit Class OleConnectionManager
                 Catch ex As OleDbException
                     ' A deadlock gets exactly one retry. RetryCount is 1 only on the first
                     ' attempt, so a second deadlock is logged and Result stays -1.
-                    If (ex.ErrorCode = 1205) And (RetryCount < 2) Then '1205=Deadlock
+                    If IsDeadlock(ex) And (RetryCount < 2) Then '1205=Deadlock
                         Dim generator As New Random
                         ' Random.Next excludes its upper bound, so the pause is 200 to 499 ms.
                         Thread.Sleep(generator.Next(200, 500))
@@ -135,7 +142,7 @@ Public MustInherit Class OleConnectionManager
                     Result = SqlCmd.ExecuteNonQuery()
 
                 Catch ex As OleDbException
-                    If (ex.ErrorCode = 1205) And (RetryCount < 2) Then '1205=Deadlock
+                    If IsDeadlock(ex) And (RetryCount < 2) Then '1205=Deadlock
                         Dim generator As New Random
                         Thread.Sleep(generator.Next(200, 500))
                         Retry = True
@@ -262,7 +269,7 @@ Public MustInherit Class OleConnectionManager
     End Function
 
     Public Shared Function AsValueString(ByVal DblVal As Double) As String
-        Return DblVal.ToString
+        Return DblVal.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Public Shared Function AsValueString(ByVal LongVal As Long) As String
