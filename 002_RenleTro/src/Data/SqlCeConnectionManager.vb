@@ -90,9 +90,10 @@ Public MustInherit Class SqlCeConnectionManager
                 Try
                     RetryCount += 1
                     'start the command
-                    Dim SqlCmd As SqlCeCommand = mSqlConnection.CreateCommand
-                    SqlCmd.CommandText = CmdText
-                    Result = SqlCmd.ExecuteNonQuery()
+                    Using SqlCmd As SqlCeCommand = mSqlConnection.CreateCommand
+                        SqlCmd.CommandText = CmdText
+                        Result = SqlCmd.ExecuteNonQuery()
+                    End Using
 
                 Catch ex As SqlCeException
                     ' A deadlock gets exactly one retry. RetryCount is 1 only on the first
@@ -161,28 +162,29 @@ Public MustInherit Class SqlCeConnectionManager
         Dim Result As Object = Nothing
         SyncLock mLockObject
             Try
-                Dim SqlCmd As SqlCeCommand = mSqlConnection.CreateCommand
-                SqlCmd.CommandText = CmdText
-                Dim Reader As SqlCeDataReader = SqlCmd.ExecuteReader()
-                Try
-                    'just read first row only!
-                    If Reader.Read Then
-                        Try
-                            Result = Reader(0)
-                        Catch ex As Exception
-                            Result = Nothing
-                            'log error
-                            LogException(ex, CmdText)
-                        End Try
-                    End If
-                Catch ex As Exception
-                    'log error
-                    LogException(ex, CmdText)
-                Finally
-                    ' Closing in Finally frees the connection for the next command even when Read
-                    ' throws.
-                    Reader.Close()
-                End Try
+                Using SqlCmd As SqlCeCommand = mSqlConnection.CreateCommand
+                    SqlCmd.CommandText = CmdText
+                    Dim Reader As SqlCeDataReader = SqlCmd.ExecuteReader()
+                    Try
+                        'just read first row only!
+                        If Reader.Read Then
+                            Try
+                                Result = Reader(0)
+                            Catch ex As Exception
+                                Result = Nothing
+                                'log error
+                                LogException(ex, CmdText)
+                            End Try
+                        End If
+                    Catch ex As Exception
+                        'log error
+                        LogException(ex, CmdText)
+                    Finally
+                        ' Closing in Finally frees the connection for the next command even when Read
+                        ' throws.
+                        Reader.Close()
+                    End Try
+                End Using
             Catch ex As Exception
                 'log error
                 LogException(ex, CmdText)
@@ -272,7 +274,7 @@ Public MustInherit Class SqlCeConnectionManager
     End Function
 
     Public Shared Function AsValueString(ByVal DblVal As Double) As String
-        Return DblVal.ToString
+        Return DblVal.ToString(System.Globalization.CultureInfo.InvariantCulture)
     End Function
 
     Public Shared Function AsValueString(ByVal LongVal As Long) As String
