@@ -223,7 +223,7 @@ Namespace Data
                 If (AllowNulls) Then
                     Param.Value = System.DBNull.Value
                 Else
-                    Param.Value = "''"
+                    Param.Value = ""
                 End If
             End If
 
@@ -359,7 +359,7 @@ Namespace Data
         End Function
 
         Public Shared Function AsValueString(ByVal DblVal As Double) As String
-            Return DblVal.ToString
+            Return DblVal.ToString(System.Globalization.CultureInfo.InvariantCulture)
         End Function
 
         Public Shared Function AsValueString(ByVal LongVal As Long) As String
