@@ -68,7 +68,8 @@ Namespace Logger
 
         ''' <summary>
         ''' Relative paths resolve against the current directory. On any failure the previous
-        ''' directory is kept and nothing is reported.
+        ''' directory is kept and nothing is reported; if no directory is set yet, the error is
+        ''' rethrown.
         ''' </summary>
         Public Sub SetLogFileDirectory(ByVal Dir As String)
             Try
@@ -78,7 +79,9 @@ Namespace Logger
                 End If
                 mLogFileDir = Dir
             Catch ex As Exception
-
+                If (mLogFileDir Is Nothing) Then
+                    Throw
+                End If
             End Try
         End Sub
 
