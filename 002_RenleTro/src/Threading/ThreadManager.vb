@@ -241,10 +241,11 @@ Public MustInherit Class ThreadManager
     Private Sub ShutdownThread()
 
         ' Did we start?
-        If (Not mShutdownEvent Is Nothing) Then
+        Dim evt As ManualResetEvent = mShutdownEvent
+        If (Not evt Is Nothing) Then
 
             ' Yes, signal a shutdown
-            mShutdownEvent.Set()
+            evt.Set()
 
             ' Call overridable
             OnShutdownEventSet()
