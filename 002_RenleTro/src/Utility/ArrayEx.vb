@@ -335,7 +335,7 @@ Public Class ArrayEx
         Dim Data1() As T = New T(-1) {}
         ' The same rule applies to the leading value: a Nothing of a reference type is left out.
         If (Not Value1 Is Nothing) Then Data1 = New T() {Value1}
-        If (Data2 Is Nothing) Then Return New T() {Value1}
+        If (Data2 Is Nothing) Then Return Data1
         Return DoConcat(Data1, Data1.Length(), Data2, Data2.Length())
     End Function
 
