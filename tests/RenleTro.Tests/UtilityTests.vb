@@ -64,6 +64,9 @@ Public Class UtilityTests
         Assert.AreEqual("0E2D", B.GetHexString())
         Assert.AreEqual("E2D0", (B << 4).GetHexString())
         Assert.AreEqual("000E", (B >> 8).GetHexString())
+        ' Shifting past the last byte clears every bit.
+        Assert.AreEqual("0000", (B << 24).GetHexString())
+        Assert.AreEqual("0000", (B >> 24).GetHexString())
         Assert.AreEqual("0E2D", B.GetHexString())
         Assert.IsTrue(B.Equals(New BitSet("E2D")))
 

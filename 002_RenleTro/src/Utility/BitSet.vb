@@ -189,7 +189,7 @@ Public Class BitSet
                     mBitData(i) = mBitData(i - ByteShifts)
                 Next
 
-                For i As Integer = ByteShifts - 1 To 0 Step -1
+                For i As Integer = Math.Min(ByteShifts, mBitData.Length) - 1 To 0 Step -1
                     mBitData(i) = 0
                 Next
 
@@ -232,7 +232,7 @@ Public Class BitSet
                     mBitData(i) = mBitData(i + ByteShifts)
                 Next
 
-                For i As Integer = mBitData.Length - ByteShifts To mBitData.Length - 1
+                For i As Integer = Math.Max(mBitData.Length - ByteShifts, 0) To mBitData.Length - 1
                     mBitData(i) = 0
                 Next
 
@@ -268,6 +268,7 @@ Public Class BitSet
     ''' Inverts every bit below Size, while spare bits in the last byte keep their value.
     ''' </summary>
     Public Sub Flip()
+        If mBitData.Length = 0 Then Return
         For i As Integer = 0 To mBitData.Length - 2
             mBitData(i) = mBitData(i) Xor &HFFUI
         Next
@@ -311,6 +312,7 @@ Public Class BitSet
     ''' Sets every bit below Size. Assigning the mask to the last byte also clears its spare bits.
     ''' </summary>
     Public Sub [Set]()
+        If mBitData.Length = 0 Then Return
         For i As Integer = 0 To mBitData.Length - 2
             mBitData(i) = &HFFUI
         Next
@@ -391,7 +393,7 @@ Public Class BitSet
     End Sub
 
     Public Sub SetBits(ByVal Data As Integer, ByVal LastBit As Integer, ByVal FirstBit As Integer)
-        SetBits(CULng(Data), LastBit, FirstBit)
+        SetBits(CULng(Data And &HFFFFFFFFL), LastBit, FirstBit)
     End Sub
 
     Public Sub SetBits(ByVal Data As UInteger, ByVal LastBit As Integer, ByVal FirstBit As Integer)
