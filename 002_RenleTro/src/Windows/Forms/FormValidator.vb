@@ -194,6 +194,7 @@ Namespace Windows.Forms
       Dim ctrl As Control = TryCast(sender, Control)
       If ctrl IsNot Nothing Then
         Dim info As ValidationControlInfo = TryCast(ctrl.Tag, ValidationControlInfo)
+        If info Is Nothing Then Exit Sub
         ' Trimming changes Text, which raises TextChanged and revalidates before the IsValid test
         ' below.
         If info.AutoTrim Then ctrl.Text = ctrl.Text.Trim
@@ -359,7 +360,8 @@ Namespace Windows.Forms
         ' non-ASCII digits, and pasted text bypasses OnKeyPress altogether.
         If Not Regex.IsMatch(val, "^[0123456789]+$") Then Return False
 
-        Dim uintVal As UInteger = CUInt(val)
+        Dim uintVal As UInteger
+        If Not UInteger.TryParse(val, uintVal) Then Return False
         If mMinValue <= uintVal AndAlso uintVal <= mMaxValue Then Return True
         If mAlwaysAllowZero AndAlso uintVal = 0 Then Return True
 
@@ -394,7 +396,7 @@ Namespace Windows.Forms
       End Sub
 
       Public Overrides Sub OnKeyPress(ByVal Ctrl As Control, ByVal e As System.Windows.Forms.KeyPressEventArgs)
-        e.Handled = Not (Char.IsControl(e.KeyChar) OrElse Char.IsDigit(e.KeyChar))
+        e.Handled = Not (Char.IsControl(e.KeyChar) OrElse Char.IsDigit(e.KeyChar) OrElse (e.KeyChar = "-"c AndAlso mMinValue < 0))
       End Sub
 
       Public Overrides Function DoValidation(ByVal Ctrl As Control) As Boolean
@@ -402,9 +404,10 @@ Namespace Windows.Forms
 
         If String.IsNullOrEmpty(val) Then Return mAllowBlank
 
-        If Not Regex.IsMatch(val, "^[0123456789]+$") Then Return False
+        If Not Regex.IsMatch(val, "^-?[0123456789]+$") Then Return False
 
-        Dim longVal As Long = CLng(val)
+        Dim longVal As Long
+        If Not Long.TryParse(val, longVal) Then Return False
         If mMinValue <= longVal AndAlso longVal <= mMaxValue Then Return True
         If mAlwaysAllowZero AndAlso longVal = 0 Then Return True
 
@@ -449,7 +452,8 @@ Namespace Windows.Forms
 
         If Not Regex.IsMatch(val, "^[0123456789]+$") Then Return False
 
-        Dim ulongVal As ULong = CULng(val)
+        Dim ulongVal As ULong
+        If Not ULong.TryParse(val, ulongVal) Then Return False
         If mMinValue <= ulongVal AndAlso ulongVal <= mMaxValue Then Return True
         If mAlwaysAllowZero AndAlso ulongVal = 0 Then Return True
 
