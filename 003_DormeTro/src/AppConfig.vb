@@ -5,7 +5,7 @@ Public Class AppConfig
     Inherits AppConfiguration
     Friend Const CONFIG_NAME = "DormeTro"
 
-    Private Const Default_LandenoNurseryConnectionString As String = "Data Source=dbserver.example\SQLEXPRESS2019;Initial Catalog=Landeno_Nursery;Persist Security Info=True;User ID=LandenoUSR1;Password=<password>"
+    Private Const Default_LandenoNurseryConnectionString As String = "Data Source=dbserver.example\SQLEXPRESS2019;Initial Catalog=Landeno_Nursery;Integrated Security=SSPI"
 
     Private Const Default_DBServerName As String = "dbserver.example\SQLEXPRESS2019"
     Private Const Default_DBName As String = "Landeno_Nursery"
