@@ -197,7 +197,16 @@ Public Class DataAccess
                         ' _executeSQLInsert.
                         Dim sqlConn As SqlConnection = Nothing
                         sqlConn = New SqlConnection(ConnectionString)
-                        retVal = _executeSQLInsert(sqlConn, SqlStatement)
+                        Try
+                            retVal = _executeSQLInsert(sqlConn, SqlStatement)
+                        Finally
+                            Try
+                                If sqlConn IsNot Nothing Then
+                                    CloseConnection(sqlConn)
+                                End If
+                            Catch
+                            End Try
+                        End Try
                     Case enumDBType.ODBC
                     Case enumDBType.SQLServerCE
                 End Select
@@ -607,6 +616,14 @@ Public Class DataAccess
             Return _ExecuteODBCNonQuery(conn, SqlStatement)
         Catch ex As Exception
             Throw ex
+        Finally
+            Try
+                If conn IsNot Nothing Then
+                    CloseODBCConnection(conn)
+                End If
+            Catch
+            End Try
+            conn = Nothing
         End Try
     End Function
     Private Shared Overloads Function _ExecuteODBCNonQuery(ByVal ODBCConn As OdbcConnection, _
@@ -868,7 +885,7 @@ Public Class DataAccess
             Try
                 cmd = New SqlCeCommand
                 cmd.CommandType = CommandType.Text
-                cmd.CommandTimeout = CommandTimeout
+                cmd.CommandTimeout = 0
                 cmd.CommandText = sqlStatement
                 cmd.Connection = sqlConn
             Catch ex As Exception
@@ -912,7 +929,7 @@ Public Class DataAccess
             Try
                 sqlConn = OpenSQLConnection(connString)
                 Return _executeSQLQuery(sqlConn, sqlStatement, datasetName)
-            Catch ex1 As SqlException
+            Catch ex1 As Exception When TypeOf ex1.GetBaseException Is SqlException
                 If ex1.GetBaseException.Message.StartsWith("General network error") Then
                     intFailCount += 1
                 Else
@@ -992,15 +1009,18 @@ Public Class DataAccess
         cmd.Connection = sqlConn
         cmd.CommandType = CommandType.Text
         cmd.CommandText = sqlStatement
-        If cmd.Connection.State <> ConnectionState.Open Then
-            cmd.Connection.Open()
-        End If
-        cmd.ExecuteNonQuery()
-        ' @@Identity is scoped to the session, so it must run on the same open connection as the
-        ' insert just above. If the statement produced no identity value, the result is NULL and
-        ' CInt of DBNull.Value throws.
-        cmd.CommandText = "Select @@Identity as InsertedID"
-        Return CInt(cmd.ExecuteScalar)
+        Try
+            If cmd.Connection.State <> ConnectionState.Open Then
+                cmd.Connection.Open()
+            End If
+            ' SCOPE_IDENTITY() only sees identity values from its own batch and scope, so it runs in
+            ' the same batch as the insert. If the statement produced no identity value, the result
+            ' is NULL and CInt of DBNull.Value throws.
+            cmd.CommandText = sqlStatement + vbCrLf + "Select SCOPE_IDENTITY() as InsertedID"
+            Return CInt(cmd.ExecuteScalar)
+        Finally
+            cmd.Dispose()
+        End Try
     End Function
     Private Shared Overloads Function _executeSQLNonQuery(ByVal connString As String, _
                                                 ByVal sqlStatement As String) As Integer
