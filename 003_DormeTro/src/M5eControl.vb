@@ -471,7 +471,7 @@ Exiting:
   Private Sub ProcessEvent(ByVal Ev As CtrlEvent)
 
     Select Case Ev.EventId
-      Case CtrlEventId.ReadTagStart
+      Case CtrlEventId.ReadTagStart, CtrlEventId.ReadTagWithTID
         ConfigureReader()
         mPollReaderEvent.Set()
 
@@ -881,7 +881,7 @@ Connected:
         End If
       End If
 
-      DataWritten(0) = &H3000 ' This is the Gen-2 Pc Value.
+      DataWritten(0) = &H3108 ' This is the Gen-2 Pc Value.
       For II As Integer = 1 To TagData.Length
         DataWritten(II) = TagData(II - 1)
       Next II
