@@ -124,6 +124,9 @@ Public Class SystemManager
 
             If Not Reader_Type = ReaderType.RG900 Then
                 If Not Me.mImpinj Is Nothing Then
+                    RemoveHandler Me.mImpinj.ConnectionStatusChanged, AddressOf MRFIDCtrl_ConnectionStatusChanged
+                    RemoveHandler Me.mImpinj.StatusChange, AddressOf MRFIDCtrl_StateChange
+                    RemoveHandler Me.mImpinj.TagsObserved, AddressOf MRFIDCtrl_RFIDTagsObserved
                     Me.mImpinj.Shutdown()
                     Me.mImpinj = Nothing
                 End If
@@ -306,7 +309,7 @@ Public Class SystemManager
     Public Sub Enable_RFIDAutoScan()
         If Not isAutoScanning Then
             If Not Reader_Type = ReaderType.RG900 Then
-                If mImpinj.IsConnected Then mImpinj.EnableRead(LLRPControl.CtrlEventId.EnableRead)
+                If Not mImpinj Is Nothing AndAlso mImpinj.IsConnected Then mImpinj.EnableRead(LLRPControl.CtrlEventId.EnableRead)
             End If
         End If
     End Sub
