@@ -282,6 +282,9 @@ Partial Public Class TorsaTiaCoreService
                 If mEmployeeSecurity > 0 Then
                     Me.Administrator = True
                 End If
+                If Not EmpDataRow.IsNull("Active") Then
+                    Me.Active = CInt(EmpDataRow.Item("Active"))
+                End If
                 If mActive > 0 Then
                     Me.IsActive = True
                 End If
@@ -444,7 +447,9 @@ Partial Public Class TorsaTiaCoreService
                             EmployeeRec.EmployeeId = EmployeeId
                             EmployeeRec.LastName = oDS.Tables(0).Rows(0).Item("LastName").ToString
                             EmployeeRec.FirstName = oDS.Tables(0).Rows(0).Item("FirstName").ToString
-                            EmployeeRec.EmployeeSecurity = oDS.Tables(0).Rows(0).Item("EmployeeSecurity")
+                            If Not oDS.Tables(0).Rows(0).IsNull("EmployeeSecurity") Then
+                                EmployeeRec.EmployeeSecurity = CInt(oDS.Tables(0).Rows(0).Item("EmployeeSecurity"))
+                            End If
                             EmployeeRec.Active = oDS.Tables(0).Rows(0).Item("Active")
                             If EmployeeRec.Active = 1 Then
                                 Return True
@@ -484,8 +489,7 @@ Partial Public Class TorsaTiaCoreService
                                             If Not (EmployeeRec Is Nothing) Then
                                                 EmployeeRec.EmployeeSecurity = 0
                                                 EmployeeRec.Active = 1
-                                                EmployeeRecord.InsertEmployee(EmployeeRec)
-                                                Return True
+                                                Return EmployeeRecord.InsertEmployee(EmployeeRec)
                                             End If
                                         Else
                                             MsgBox("Admin ID was incorrect!", , "Incorrect ID")
