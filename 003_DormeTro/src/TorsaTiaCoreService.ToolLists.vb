@@ -78,8 +78,10 @@ Partial Public Class TorsaTiaCoreService
                             DedicatedUseDesc = oDR.Item(column.ColumnName).ToString & ""
 
                         Case "RECORDLASTUPDATED"
-                            ' Unlike the other dates, this one has no DBNull check.
-                            RecordLastUpdated = CType(oDR.Item(column.ColumnName).ToString & "", Date)
+                            ' Like the other dates, a null leaves the field at its default value.
+                            If Not IsDBNull(oDR.Item(column.ColumnName)) Then
+                                RecordLastUpdated = CType(oDR.Item(column.ColumnName).ToString & "", Date)
+                            End If
 
                         Case "TOOLREMOVED"
                             If oDR.Item(column.ColumnName).ToString = "1" Then
