@@ -321,11 +321,11 @@ Partial Public Class TorsaTiaCoreService
                                                           & " WHERE AssetID = '{0}'", Replace(ToolID, "'", "''"))
 
                         ' The tag delete runs only when exactly one Tools row was removed. The
-                        ' result is True only if exactly one TagAssoc row also goes. A tool with
-                        ' no tag, or with two, returns False even though its Tools row is already
-                        ' deleted.
+                        ' result is True once that Tools row is deleted, whether the tool had
+                        ' no tag, one tag or several.
                         If DA.ExecuteNonQuery(SQLStr) = 1 Then
-                            Return DA.ExecuteNonQuery(DeleteFromTagsStr) = 1
+                            DA.ExecuteNonQuery(DeleteFromTagsStr)
+                            Return True
                         End If
                     Catch Exc As Exception
                         AppLogger.LogMsg(LogLevel.Fatal, "Globals: Exception in TorsaTiaCoreService.DeleteToolById: {0}", Exc.Message)
@@ -562,9 +562,9 @@ Partial Public Class TorsaTiaCoreService
                 If OpenConnection(cn, ErrorStr) Then
                     Try
 
-                        ' CStr formats each DateTime with the current culture's date and time
-                        ' pattern, not the fixed pattern that UpdateTool and InsertTool use.
-                        SQLstr = "UPDATE Tools SET LastMaintDate = '" & CStr(MaintDate) & "', MaintDueDate = '" & CStr(MaintDueDate) & "' WHERE ToolID = '" & Replace(ToolID, "'", "''") & "'"
+                        ' DateToInsertValue gives each DateTime the fixed pattern that UpdateTool
+                        ' and InsertTool use, whatever the current culture.
+                        SQLstr = "UPDATE Tools SET LastMaintDate = " & DateToInsertValue(MaintDate) & ", MaintDueDate = " & DateToInsertValue(MaintDueDate) & " WHERE ToolID = '" & Replace(ToolID, "'", "''") & "'"
 
                         ' True when at least one Tools row matched the ToolID.
                         retval = (DA.ExecuteNonQuery(SQLstr) > 0)

@@ -249,6 +249,21 @@ Public Class AssetTests
         CollectionAssert.AreEqual({"Caliper", "Crimper"}, Rows("SELECT Description FROM Tools WHERE ToolID IN (@p0, @p1) ORDER BY ToolID", Id(2), Id(3)))
     End Sub
 
+    <Test>
+    Public Sub TagInitialization_RenamingAToolWithTwoTags_KeepsTheTool()
+        Tool(5, "Gauge", "I")
+        Exec("INSERT INTO TagAssoc (TagId, AssetType, AssetId) VALUES (@p0, 'T', @p1)", Tid(6), Id(5))
+        EditAsset(Sub(f)
+                      Scan(f, Tid(5), Function() f.txtToolID.Text = Id(5))
+                      Present()
+                      f.txtToolID.Text = Id(1)
+                      f.btnSave.PerformClick()
+                  End Sub)
+
+        CollectionAssert.AreEqual({"Gauge"}, Rows("SELECT Description FROM Tools WHERE ToolID IN (@p0, @p1)", Id(5), Id(1)))
+        CollectionAssert.AreEqual({"T|" & Id(1)}, Rows("SELECT AssetType, AssetId FROM TagAssoc WHERE TagId = @p0", Tid(5)))
+    End Sub
+
     ''' <summary>
     ''' Menu ▸ Send to/Retrn frm Maint.: `wait` runs in the wait dialog (default: the tag is presented),
     ''' then `act` in frmMarkItemAs (the field empty again), and "Done" closes it.
