@@ -78,10 +78,8 @@ Partial Public Class TorsaTiaCoreService
 						Case "TOOLID"
 							ToolID = oDR(col.ColumnName).ToString()
 						Case "TIMESTAMP"
-							' A null date has empty text, which CDate rejects. The catch below
-							' then ends the loop, so every column after this one in table order
-							' keeps its default.
-							TimeStamp = CDate(oDR(col.ColumnName).ToString())
+							' A null date is skipped, so TimeStamp keeps its default.
+							If Not IsDBNull(oDR(col.ColumnName)) Then TimeStamp = CDate(oDR(col.ColumnName).ToString())
 						Case "EMPLOYEEID"
 							EmployeeID = oDR(col.ColumnName).ToString()
 						Case "CURRENTSTATUS"
@@ -139,16 +137,18 @@ Partial Public Class TorsaTiaCoreService
 			Using conn As New SqlConnection(GlobalFunctions.GetDBSqlConnectionString())
 				Dim msg As String = ""
 				If OpenConnection(conn, msg) Then
+					Dim readCmd As SqlCommand = Nothing
+					Dim readConn As SqlConnection = Nothing
 					Try
 						' A non-numeric or out-of-range tool ID makes CInt throw. The catch below
 						' rethrows it, so callers get an exception rather than Nothing.
 						Dim SQLCmd As String = String.Format("Select * from ToolStatus where ToolID = {0}", IntegerToInsertValue(CInt(pToolID)))
 
-						Dim readCmd As SqlCommand = New SqlCommand(SQLCmd)
+						readCmd = New SqlCommand(SQLCmd)
 						' The query runs on its own connection built from DBConnString, which the
 						' constructor sets. The connection opened above only decides whether the
 						' query runs at all.
-						Dim readConn As SqlConnection = New SqlConnection(DBConnString)
+						readConn = New SqlConnection(DBConnString)
 
 						readCmd.CommandType = CommandType.Text
 						readCmd.Connection = readConn
@@ -161,7 +161,7 @@ Partial Public Class TorsaTiaCoreService
 								With ts
 
 									If Not IsDBNull(reader("ToolID")) Then
-										.ToolID = reader("RecordID").ToString()
+										.ToolID = reader("ToolID").ToString()
 									End If
 									If Not IsDBNull(reader("TimeStamp")) Then
 										.TimeStamp = CType(reader("TimeStamp"), DateTime)
@@ -218,6 +218,9 @@ Partial Public Class TorsaTiaCoreService
 						' reported through the return value.
 						AppLogger.LogMsgUncond(LogLevel.Warning, "Error in {0}.{1} Error={2}", clsName, "GetByToolId", ex.ToString)
 						Throw New Exception("Error in ToolStatusDBCmd.GetByToolId", ex)
+					Finally
+						If readConn IsNot Nothing Then readConn.Dispose()
+						If readCmd IsNot Nothing Then readCmd.Dispose()
 					End Try
 				End If
 				If conn.State = ConnectionState.Open Then conn.Close()
@@ -234,7 +237,7 @@ Partial Public Class TorsaTiaCoreService
 					Try
 						' Single quotes in ToolID are doubled so the value stays one SQL literal.
 						' For example, A'1 is sent as 'A''1'.
-						SQLCmd = "Update ToolStatus SET ExpectedReturnDate = '" & ExpectedDate & "' Where ToolID = '" & Replace(ToolID, "'", "''") & "'"
+						SQLCmd = "Update ToolStatus SET ExpectedReturnDate = " & TorsaTiaCoreService.DateToInsertValue(ExpectedDate) & " Where ToolID = '" & Replace(ToolID, "'", "''") & "'"
 						' True when at least one row changed. An unknown ToolID gives False.
 						Return DA.ExecuteNonQuery(SQLCmd) > 0
 					Catch ex As Exception
