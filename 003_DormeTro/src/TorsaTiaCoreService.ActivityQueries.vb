@@ -366,7 +366,7 @@ Partial Public Class TorsaTiaCoreService
                         End If
                         ' Rows are kept when DateOut is strictly later than BeginDate, compared
                         ' after SQL Server converts the quoted text.
-                        sql = "Select * from ActivityLog Where PCWO = '" & pPCWO.Trim & "' AND Disposition = 1 AND DateOut > '" & If(BeginDate, "").Replace("'", "''") & "'"
+                        sql = "Select * from ActivityLog Where PCWO = '" & pPCWO.Trim & "' AND Zone = '" & Zone & "' AND Disposition = 1 AND DateOut > '" & If(BeginDate, "").Replace("'", "''") & "'"
                         oDS = TorsaTiaCoreService.DA.ExecuteQuery(sql)
                         Dim found As Boolean = False
                         ' Keeps the first row seen for each TagID and drops later ones. This query
@@ -450,11 +450,10 @@ Partial Public Class TorsaTiaCoreService
                             Zone = Zone.Replace("'", "''")
                         End If
 
-                        ' ToShortDateString drops the time, so both bounds fall at midnight. A
-                        ' ReportDateTo of 14:30 on a given day becomes midnight at the start of
-                        ' that day, and rows later that day fall outside the range. The date text
-                        ' follows the current culture.
-                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND Disposition = 1 AND DateIn >= '" & App.Configuration.ReportDateFrom.ToShortDateString & "' AND DateIn <= '" & App.Configuration.ReportDateTo.ToShortDateString & "' ORDER BY PCWO"
+                        ' ToShortDateString drops the time from ReportDateFrom, so the lower bound
+                        ' falls at midnight. ReportDateTo keeps its time, as in the other report
+                        ' queries. The date text follows the current culture.
+                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND Disposition = 1 AND DateIn >= '" & App.Configuration.ReportDateFrom.ToShortDateString & "' AND DateIn <= '" & App.Configuration.ReportDateTo & "' ORDER BY PCWO"
 
 
                         AppLogger.LogMsg(LogLevel.Debug, "GetFMEActivityAllWorkGroups SQL Query = " & sql)
