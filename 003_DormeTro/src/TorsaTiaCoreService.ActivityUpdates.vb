@@ -77,9 +77,9 @@ Partial Public Class TorsaTiaCoreService
                         Return False
                     Catch ex As Exception
                         AppLogger.LogMsgUncond(LogLevel.Error, "Error querying if tool is checked into fme zone.  tool: " & ToolID, SystemManager.getFullErrorMessage(ex))
-                        ' A query error returns False, the same answer as a tool that is not
-                        ' checked out. The exception is logged but not rethrown.
-                        Return False
+                        ' A query error is logged and then rethrown, wrapped with the original
+                        ' exception as the inner one.
+                        Throw New Exception("Error in " & New StackFrame().GetMethod().Name & "().", ex)
                     End Try
                 End If
                 If conn.State = ConnectionState.Open Then
@@ -276,7 +276,7 @@ Partial Public Class TorsaTiaCoreService
                         End If
                         sql = "Update ActivityLog Set Quantity = " & AR.Quantity.ToString() &
                             ", ActionCode = " & TorsaTiaCoreService.StringToInsertValue(AR.ActionCode.ToString(), 1, False) &
-                            ", Remarks = " & TorsaTiaCoreService.StringToInsertValue(AR.Remarks, 100, True) &
+                            ", Remarks = " & TorsaTiaCoreService.StringToInsertValue(AR.Remarks, 250, True) &
                             ", CheckOutScanPerformed = " & outScanPerformed.ToString() &
                             ", CheckInScanPerformed = " & inScanPerformed.ToString() &
                             ", CheckOutScanPassed = " & outScanPassed.ToString() &
