@@ -337,9 +337,9 @@ Partial Public Class TorsaTiaCoreService
 
         Try
 
-            ' The date is sent as text in the local culture's format, so SQL Server must be able
-            ' to parse that format into InventoryDate.
-            sCmdText = "Insert Into InventoryMaster (InventoryID, InventoryDate, InventoriedBy, Location) VALUES ('" & Replace(InvID, "'", "''") & "', '" & Now.ToString & "', '" & Replace(CreatedBy, "'", "''") & "', '" & Replace(Location, "'", "''") & "')"
+            ' The date is sent as text in DateToInsertValue's fixed pattern, whatever the current
+            ' culture.
+            sCmdText = "Insert Into InventoryMaster (InventoryID, InventoryDate, InventoriedBy, Location) VALUES ('" & Replace(InvID, "'", "''") & "', " & DateToInsertValue(Now) & ", '" & Replace(CreatedBy, "'", "''") & "', '" & Replace(Location, "'", "''") & "')"
 
             Return (DA.ExecuteNonQuery(sCmdText) = 1)
 
