@@ -226,8 +226,8 @@ Public Class clsElectronicMail : Inherits ThreadManager
                     Exit Try
                 End If
 
-                ' Drain fully, because SendTheEmail enqueues an EmailSent. That event is handled
-                ' in this same pass, not after the next wake-up.
+                ' Drain fully, so every queued request is handled in this same pass, not after
+                ' the next wake-up.
                 Do While Not mEventQueue.IsEmpty
                     ProcessEvent(mEventQueue.Dequeue)
                 Loop
@@ -254,9 +254,9 @@ Public Class clsElectronicMail : Inherits ThreadManager
             Case CtrlEventId.SendEmail
                 SendTheEmail(Ev.Data)
             Case CtrlEventId.EmailSent
-                ' Reports whatever Success holds when this event is dequeued, which is the outcome
-                ' of the most recently processed send.
-                RaiseEvent EmailSendResult(Me, Success)
+                ' Reports the outcome carried in the event data, which is the result of the send
+                ' that produced this event.
+                RaiseEvent EmailSendResult(Me, CBool(Ev.Data))
         End Select
     End Sub
 
@@ -266,7 +266,7 @@ Public Class clsElectronicMail : Inherits ThreadManager
         Dim mFrom As System.Net.Mail.MailAddress
         Try
             mFrom = New Mail.MailAddress(pEmailData.mFrom)
-            Dim Tos() As String = pEmailData.mTo.Split(";")
+            Dim Tos() As String = pEmailData.mTo.Split(New Char() {";"c}, StringSplitOptions.RemoveEmptyEntries)
             ' Disposing the message also disposes any added attachment, so a caller cannot reuse
             ' an Attachment after it is sent.
             Using mMsg As New System.Net.Mail.MailMessage
@@ -291,9 +291,9 @@ Public Class clsElectronicMail : Inherits ThreadManager
             AppLogger.LogMsgUncond(LogLevel.Error, "Error in clsElectronicMail.SendTheEmail: {0}", ex.ToString())
             Success = False
         End Try
-        ' This sits outside the Try so that every send, successful or not, queues exactly one
+        ' This sits outside the Try so that every send, successful or not, handles exactly one
         ' EmailSent.
-        mEventQueue.Enqueue(New CtrlEvent(CtrlEventId.EmailSent))
+        ProcessEvent(New CtrlEvent(CtrlEventId.EmailSent, Success))
     End Sub
 
     ''' <summary>

@@ -87,9 +87,13 @@ Public Class MailSoundTests
         Return Directory.GetFiles(MailDir, "*.eml").Select(Function(f) File.ReadAllText(f)).FirstOrDefault(Function(m) m.Contains(part))
     End Function
 
-    <Test>
-    Public Sub SetupSendTestEmail_StoresTheMessageAsConfigured_AndSaysItWasSent()
+    ' A recipient list may end with its separator.
+    <TestCase("lead@localhost;desk@localhost")>
+    <TestCase("lead@localhost;desk@localhost;")>
+    Public Sub SetupSendTestEmail_StoresTheMessageAsConfigured_AndSaysItWasSent(recipients As String)
         Shown.Clear()
+        App.Configuration.Email_ToAddress = recipients
+        If Directory.Exists(MailDir) Then Array.ForEach(Directory.GetFiles(MailDir, "*.eml"), AddressOf File.Delete)
         Using setup As New frmSetup()
             setup.Show()
             DirectCast(setup.Controls.Find("tcSetup", True).Single(), TabControl).SelectTab("tpEmail")
