@@ -76,10 +76,11 @@ Public Class frmDXReports
     Private Sub btnDeviceUsageSummary_Click(sender As Object, e As EventArgs) Handles btnDeviceUsageSummary.Click
         Try
             ' show report               
-            Dim rpt As New rptDevUsageSummry()
-            rpt.taDeviceUsageSummry1.Connection.ConnectionString = App.Configuration.SQLConnectionString
-            rpt.taDeviceUsageSummry1.FillByDevUsageSummry(rpt.dsReports1.tblDeviceUsageSummry, "", "")
-            rpt.ShowPreviewDialog()
+            Using rpt As New rptDevUsageSummry()
+                rpt.taDeviceUsageSummry1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                rpt.taDeviceUsageSummry1.FillByDevUsageSummry(rpt.dsReports1.tblDeviceUsageSummry, "", "")
+                rpt.ShowPreviewDialog()
+            End Using
         Catch ex As Exception
             MsgBox(ex.Message)
             AppLogger.LogMsgUncond(LogLevel.LOG_ERROR, "Error in btnDeviceUsageSummary_Click:  " & ex.Message)
@@ -127,7 +128,7 @@ Public Class frmDXReports
     End Sub
     Private Sub btnAllAssets_MouseUp(sender As Object, e As MouseEventArgs) Handles btnCheckedInDevices.MouseUp
         If e.Button = System.Windows.Forms.MouseButtons.Right Then
-            Me.cmsRightClick.Show()
+            Me.cmsRightClick.Show(CType(sender, Control), e.Location)
         End If
     End Sub
 
@@ -158,6 +159,8 @@ Public Class frmDXReports
                 rpt.ShowDialog()
             End Using
         Catch ex As Exception
+            MsgBox(ex.Message)
+            AppLogger.LogMsgUncond(LogLevel.LOG_ERROR, "Error in btnRprMaintActvty_Click:  " & ex.Message)
         End Try
 
     End Sub
