@@ -288,6 +288,9 @@ Public Class frmEditAsset
                 If txtToolID.Text.Trim <> "" Then
                     If TorsaTiaCoreService.ToolRecord.DoesToolExist(txtToolID.Text) Then
                         ToolRec = New TorsaTiaCoreService.ToolRecord(txtToolID.Text)
+                        PopulateScreen(ToolRec)
+                        DataBaseAction = "UPDATE"
+                        InitToolID = txtToolID.Text
                     Else
                         ' Kept so GetToolByToolID can attach the tag once an existing asset ID is
                         ' entered.
@@ -319,18 +322,20 @@ Public Class frmEditAsset
                 ' they are set here.
                 ClearScreen()
                 ToolRec = New TorsaTiaCoreService.ToolRecord(pToolId)
-                ' A tag scanned before the asset ID was entered is attached to the loaded record.
-                If SavedTagID <> "" Then 'If a tagId was scanned prior to the toolid being entered...
-                    ToolRec.TagID = SavedTagID
-                End If
                 PopulateScreen(ToolRec)
+                ' A tag scanned before the asset ID was entered is put on screen, so the save attaches
+                ' it to the loaded record.
+                If SavedTagID <> "" Then 'If a tagId was scanned prior to the toolid being entered...
+                    txtTagID.Text = SavedTagID
+                End If
                 InitToolID = txtToolID.Text
                 DataBaseAction = "UPDATE"
                 txtDescription.Focus()
             Else
                 ClearScreen()
-                ' Restores the typed ID that ClearScreen just blanked.
+                ' Restores the typed ID and any scanned tag that ClearScreen just blanked.
                 txtToolID.Text = pToolId
+                txtTagID.Text = SavedTagID
                 'So, there is no Tool with this ID
                 DataBaseAction = "INSERT"
                 txtDescription.Focus()
@@ -751,7 +756,8 @@ Public Class frmEditAsset
                     If LastTagID = TagID Then Exit Sub 'Just in Case
                     LastTagID = TagID
                     'Play a Sound 
-                    With New NAudio.Wave.WaveOut
+                    Dim player As New NAudio.Wave.WaveOut
+                    With player
 
                         ' The sound plays before the lookup, so if this file is missing from the
                         ' working directory or unreadable, the Catch below skips GetToolByTID and
@@ -760,7 +766,13 @@ Public Class frmEditAsset
                         Dim bytes As Byte() = System.IO.File.ReadAllBytes("ItemScanned.wav")
                         Dim ms As New System.IO.MemoryStream(bytes)
                         ' The data is converted to PCM so the WAV file can be played by WaveOut.
-                        .Init(New NAudio.Wave.BlockAlignReductionStream(NAudio.Wave.WaveFormatConversionStream.CreatePcmStream(New NAudio.Wave.WaveFileReader(ms))))
+                        Dim src As New NAudio.Wave.BlockAlignReductionStream(NAudio.Wave.WaveFormatConversionStream.CreatePcmStream(New NAudio.Wave.WaveFileReader(ms)))
+                        .Init(src)
+                        AddHandler player.PlaybackStopped, Sub(s, a)
+                                                               player.Dispose()
+                                                               src.Dispose()
+                                                               ms.Dispose()
+                                                           End Sub
                         ' NAudio WaveOut volume runs from 0.0 to 1.0.
                         .Volume = App.Configuration.VolumeSlider
                         .Play()
@@ -954,10 +966,12 @@ Public Class frmEditAsset
                         If TorsaTiaCoreService.ToolRecord.LookupToolById(txtToolID.Text, existingToolRec) Then
 
                             MsgBox("Tool ID cannot be changed to an ID that already exists in the database!")
+                            Return
 
                         ElseIf TorsaTiaCoreService.ActivityRecord.IsToolCheckedOutOfITArea(InitToolID) Then
 
                             MsgBox("Tool ID cannot be changed for a Tool currently checked out!")
+                            Return
 
                         ElseIf MsgBox("Changing the Tool ID will delete the old tool record before adding a record with the new Tool ID. Proceed?",
                                       MsgBoxStyle.YesNo, "Tool Record Warning") = MsgBoxResult.Yes Then
@@ -996,6 +1010,8 @@ Public Class frmEditAsset
 
                             End If
 
+                        Else
+                            Return
                         End If
                     Else
                         If TorsaTiaCoreService.ToolRecord.UpdateTool(ToolRec) Then
@@ -1054,6 +1070,7 @@ Public Class frmEditAsset
                 ' State is reset only after a save that did not return early. A failed save keeps
                 ' the screen and record so the user can retry.
                 DataBaseAction = ""
+                RecrdChanged = False
 
                 ClearScreen()
                 ' Cleared so that rescanning the same tag after a save is not ignored.
