@@ -49,9 +49,12 @@ Public Class frmEditDeviceType
             ' Kept before the record is overwritten below, since after that the record holds only
             ' the new name.
             Dim oldName = Me.DeviceTypeToEdit.DeviceType
+            Dim oldActive = Me.DeviceTypeToEdit.Active
             Me.DeviceTypeToEdit.DeviceType = Trim(Me.txtDeviceType.Text)
             Me.DeviceTypeToEdit.Active = Me.chkActive.Checked
             If TorsaTiaCoreService.DeviceTypeRecord.UpdateDeviceType(oldName, Me.DeviceTypeToEdit) = False Then
+                Me.DeviceTypeToEdit.DeviceType = oldName
+                Me.DeviceTypeToEdit.Active = oldActive
                 MsgBox("Error Saving Asset Type", vbCritical, Me.Text & " - Error")
                 Return
             End If
@@ -71,7 +74,7 @@ Public Class frmEditDeviceType
 
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
         Try
-            Dim whatsUp = InputBox("Enter the New Asset Type", "Add Asset Type", "", Me.btnAdd.Left, Me.btnAdd.Top)
+            Dim whatsUp = InputBox("Enter the New Asset Type", "Add Asset Type", "", Me.btnAdd.Left, Me.btnAdd.Top).Trim
             ' InputBox also returns "" when Cancel is pressed, so cancelling shows the blank
             ' message.
             If whatsUp = "" Then
@@ -109,6 +112,7 @@ Public Class frmEditDeviceType
     Private Sub llRemoveDeviceType_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llRemoveDeviceType.LinkClicked
         Try
             TorsaTiaCoreService.DeviceTypeRecord.DeleteDeviceType(CStr(Me.lstITDeviceType.SelectedItem))
+            Me.DeviceTypeToEdit = Nothing
 
             If CoreService.GetDeviceTypes(AllDeviceTypes) = False Then
                 Return

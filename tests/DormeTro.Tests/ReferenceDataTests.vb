@@ -248,6 +248,7 @@ Public Class ReferenceDataTests
         CollectionAssert.AreEqual({"Enter the New Asset Type", "The Asset Type can not be blank.", "Enter the New Asset Type", "This Asset Type Already Exists.",
                                    "Record Not Saved", "The Asset Type can not be blank.", "Error Saving Asset Type"}, Seen)
         Assert.AreEqual(1, Rows("SELECT DeviceType FROM DeviceTypes WHERE DeviceType = @p0", DevType & "C").Count)
+        CollectionAssert.Contains(Globals.AllDeviceTypes.Select(Function(d) d.DeviceType).ToList(), DevType & "C", "the refused rename is not kept in the loaded list")
 
         Seen.Clear()
         Answers.Enqueue("")
