@@ -27,11 +27,14 @@ Public Class frmEditITStorageArea
             ' name and the edited record. ZoneRecToEdit is the entry held in AllZones, so the
             ' assignments below change the shared list even before the save.
             Dim oldzone As String = ZoneRecToEdit.Zone
+            Dim oldactive As Boolean = ZoneRecToEdit.Active
             ZoneRecToEdit.Zone = txtNewArea.Text.Trim
             ZoneRecToEdit.Active = chkActive.Checked
             Dim success As Boolean = ZoneRecord.UPdateZone(oldzone, ZoneRecToEdit)
 
             If Not success Then
+                ZoneRecToEdit.Zone = oldzone
+                ZoneRecToEdit.Active = oldactive
                 MsgBox("Error Saving Zone", vbCritical, Text + " - Error")
                 Exit Sub
             End If
@@ -48,7 +51,7 @@ Public Class frmEditITStorageArea
     End Sub
 
     Private Sub btnAdd_Click(sender As Object, e As EventArgs) Handles btnAdd.Click
-        Dim newarea As String = InputBox("Enter the New Zone", "Add Zone", "", btnAdd.Left, btnAdd.Top)
+        Dim newarea As String = InputBox("Enter the New Zone", "Add Zone", "", btnAdd.Left, btnAdd.Top).Trim
 
         ' InputBox returns "" when the user cancels, so Cancel also ends up here.
         If newarea = "" Then
@@ -99,6 +102,7 @@ Public Class frmEditITStorageArea
 
     Private Sub llRemoveZone_LinkClicked(sender As Object, e As LinkLabelLinkClickedEventArgs) Handles llRemoveZone.LinkClicked
         ZoneRecord.DeleteZone(lstITStorageArea.SelectedItem)
+        ZoneRecToEdit = Nothing
 
         Dim success = ZoneRecord.GetZones(Globals.AllZones)
         If success Then

@@ -269,6 +269,7 @@ Public Class ReferenceDataTests
                                    "Record Not Saved", "The Zone can not be blank.", "Error Saving Zone"}, Seen)
         Assert.IsTrue(ZoneRecord.LookupZone(Zone & "C"))
         Assert.IsTrue(ZoneRecord.LookupZone("Zone"))
+        CollectionAssert.Contains(Globals.AllZones.Select(Function(z) z.Zone).ToList(), Zone & "C", "the refused rename is not kept in the loaded list")
     End Sub
 
     Private Function Employee(id As String) As ListViewItem
