@@ -149,7 +149,9 @@ Public Class frmInventory
 
     Private Sub DisableImpinjReader()
         Try
-            If mImpinj.IsConnected AndAlso mImpinj.IsRunning Then
+            If mImpinj Is Nothing Then
+                SysMgr.Disable_RFIDAutoScan()
+            ElseIf mImpinj.IsConnected AndAlso mImpinj.IsRunning Then
                 mImpinj.DisableRead()
             End If
         Catch ex As Exception
@@ -219,7 +221,13 @@ Public Class frmInventory
                         Dim wo = New WaveOut()
                         Dim data = File.ReadAllBytes("ItemScanned.wav")
                         Dim ms = New MemoryStream(data)
-                        wo.Init(New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(ms))))
+                        Dim soundStream = New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(ms)))
+                        wo.Init(soundStream)
+                        AddHandler wo.PlaybackStopped, Sub(s, a)
+                                                           wo.Dispose()
+                                                           soundStream.Dispose()
+                                                           ms.Dispose()
+                                                       End Sub
                         wo.Volume = App.Configuration.VolumeSlider
                         wo.Play()
                         ' LastTagID is set before the lookup, so an unknown tag is not looked up
@@ -233,9 +241,8 @@ Public Class frmInventory
                             tr.Tool_Status = Globals.CoreService.GetToolStatus(tr.ToolId)
                             If tr.ToolId = "" Then
                                 tsslMessage.Text = "Unknown Tag"
-                                ' Exit Sub leaves the whole batch, so later tags in TagList are
-                                ' not handled in this call.
-                                Exit Sub
+                                ' Continue For moves on to the remaining tags in this batch.
+                                Continue For
                             End If
                             If tr.ToolId IsNot Nothing Then
                                 AddToInventory(tr)
@@ -245,8 +252,8 @@ Public Class frmInventory
                             End If
                         Else
                             tsslMessage.Text = "Unknown Tag"
-                            ' Exit Sub here also skips every remaining tag in this batch.
-                            Exit Sub
+                            ' Continue For moves on to the remaining tags in this batch.
+                            Continue For
                         End If
                     End If
 
