@@ -90,9 +90,9 @@ Partial Public Class frmMain
             If Not booIsClosing Then
 
                 booIsClosing = True
-                SysMgr.ShutdownReader()
 
                 If SysMgr IsNot Nothing Then
+                    SysMgr.ShutdownReader()
                     SysMgr = Nothing
                 End If
 
@@ -139,7 +139,6 @@ Partial Public Class frmMain
 
             'Initialize config values
             tsslMessage.Text = "Version:  " & My.Application.Info.Version.ToString
-            lblCartIdValue.Text = CartID
 
             If IsReadOnly Then
                 btnCheckOutTools1.Enabled = False
@@ -169,6 +168,7 @@ Partial Public Class frmMain
             Else
                 CartID = App.Configuration.StationID
             End If
+            lblCartIdValue.Text = CartID
 
             lblZoneValue.Text = CurrentZone
 
