@@ -60,7 +60,9 @@ Partial Public Class frmMain
                                         Dim audiooutputDevice As New WaveOut()
                                         Dim soundBytes() As Byte = File.ReadAllBytes("ItemScanned.wav")
                                         Dim m_savedstream As New System.IO.MemoryStream(soundBytes)
-                                        audiooutputDevice.Init(New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream))))
+                                        Dim scanSound As New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream)))
+                                        audiooutputDevice.Init(scanSound)
+                                        ReleaseOnStop(audiooutputDevice, scanSound)
                                         'added 8-8-16 to set audio output to config file so it can easier be tested instead of compiling it
                                         audiooutputDevice.Volume = App.Configuration.VolumeSlider
                                         ' Play returns at once, so the handling below runs while
@@ -144,7 +146,9 @@ Partial Public Class frmMain
                                         Dim audiooutputDevice As New WaveOut()
                                         Dim soundBytes() As Byte = File.ReadAllBytes("ItemScanned.wav")
                                         Dim m_savedstream As New System.IO.MemoryStream(soundBytes)
-                                        audiooutputDevice.Init(New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream))))
+                                        Dim scanSound As New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream)))
+                                        audiooutputDevice.Init(scanSound)
+                                        ReleaseOnStop(audiooutputDevice, scanSound)
                                         'added 8-8-16 to set audio output to config file so it can easier be tested instead of compiling it
                                         audiooutputDevice.Volume = App.Configuration.VolumeSlider
                                         audiooutputDevice.Play()
@@ -171,7 +175,9 @@ Partial Public Class frmMain
                                                     Dim audiooutputDevice As New WaveOut()
                                                     Dim soundBytes() As Byte = File.ReadAllBytes("ItemScanned.wav")
                                                     Dim m_savedstream As New System.IO.MemoryStream(soundBytes)
-                                                    audiooutputDevice.Init(New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream))))
+                                                    Dim scanSound As New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream)))
+                                                    audiooutputDevice.Init(scanSound)
+                                                    ReleaseOnStop(audiooutputDevice, scanSound)
                                                     'added 8-8-16 to set audio output to config file so it can easier be tested instead of compiling it
                                                     audiooutputDevice.Volume = App.Configuration.VolumeSlider
                                                     audiooutputDevice.Play()
@@ -212,7 +218,9 @@ Partial Public Class frmMain
                                         Dim audiooutputDevice As New WaveOut()
                                         Dim soundBytes() As Byte = File.ReadAllBytes("ItemScanned.wav")
                                         Dim m_savedstream As New System.IO.MemoryStream(soundBytes)
-                                        audiooutputDevice.Init(New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream))))
+                                        Dim scanSound As New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(m_savedstream)))
+                                        audiooutputDevice.Init(scanSound)
+                                        ReleaseOnStop(audiooutputDevice, scanSound)
                                         'added 8-8-16 to set audio output to config file so it can easier be tested instead of compiling it
                                         audiooutputDevice.Volume = App.Configuration.VolumeSlider
                                         audiooutputDevice.Play()
@@ -263,11 +271,10 @@ Partial Public Class frmMain
                                                 Call ClearDetailFields()
                                                 FME_AR = Nothing
                                                 SysMgr.Enable_RFIDAutoScan()
-                                                ' Exit Sub leaves the whole batch, not just this
-                                                ' tag. Tags after this one in TIDList are not
-                                                ' handled, and the TIDList.Clear at the end of the
-                                                ' method does not run. The Finally block still runs.
-                                                Exit Sub
+                                                ' Exit Try leaves only this tag. The Finally block
+                                                ' runs, and handling goes on with the next tag in
+                                                ' TIDList.
+                                                Exit Try
                                             End If
 
                                             FME_AR.Disposition = 0
@@ -394,6 +401,13 @@ Partial Public Class frmMain
 
         audioFile.Dispose()
         audioFile = Nothing
+    End Sub
+
+    Private Sub ReleaseOnStop(ByVal device As WaveOut, ByVal stream As WaveStream)
+        AddHandler device.PlaybackStopped, Sub(s, e)
+                                               device.Dispose()
+                                               stream.Dispose()
+                                           End Sub
     End Sub
 
     Private Sub btnManualCkOut_Click(sender As Object, e As EventArgs) Handles btnManualCkOut.Click
