@@ -56,8 +56,10 @@ Partial Public Class frmMain
                     End If
                 Else
                     ' With no tool record, only the tool ID from the activity record can be shown.
-                    ' Description and dates keep whatever they held before.
+                    ' Description is cleared and the return date defaults to today.
                     txtToolID.Text = FMR_AR.ToolId
+                    txtDescription.Text = ""
+                    dtpExptdRtrnDte.Value = Date.Now
                 End If
 
 
@@ -211,6 +213,7 @@ Partial Public Class frmMain
 
                             If ActivityRecord.InsertActivityRecord(ar) = False Then
                                 MsgBox("There was an error saving item:  " & ar.ToolRec.Description)
+                                Continue For
                             End If
 
                             'Update Tool Status in core db
