@@ -232,7 +232,7 @@ Partial Class frmMarkItemAs
         Me.btnDone.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnDone.BackColor = System.Drawing.Color.Gainsboro
         Me.btnDone.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.btnDone.Location = New System.Drawing.Point(857, 1035)
+        Me.btnDone.Location = New System.Drawing.Point(900, 743)
         Me.btnDone.Margin = New System.Windows.Forms.Padding(4)
         Me.btnDone.Name = "btnDone"
         Me.btnDone.Size = New System.Drawing.Size(100, 28)
@@ -425,7 +425,7 @@ Partial Class frmMarkItemAs
         Me.btnStartRFID.Anchor = CType((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
         Me.btnStartRFID.BackColor = System.Drawing.Color.Gainsboro
         Me.btnStartRFID.FlatStyle = System.Windows.Forms.FlatStyle.Flat
-        Me.btnStartRFID.Location = New System.Drawing.Point(844, 743)
+        Me.btnStartRFID.Location = New System.Drawing.Point(798, 743)
         Me.btnStartRFID.Margin = New System.Windows.Forms.Padding(4)
         Me.btnStartRFID.Name = "btnStartRFID"
         Me.btnStartRFID.Size = New System.Drawing.Size(100, 28)
