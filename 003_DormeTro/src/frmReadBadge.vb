@@ -177,7 +177,9 @@ Public Class frmReadBadge
 
             End If
             If RequestType = "PCWO" Then
-                ReadBadgeResult = ReadBadgeStatus.PCWOEntered
+                If txtBadgeNumber.Text <> "" Then
+                    ReadBadgeResult = ReadBadgeStatus.PCWOEntered
+                End If
                 If mPCWO = "" And txtBadgeNumber.Text.Trim <> "" Then
                     mPCWO = txtBadgeNumber.Text.Trim
                 End If
@@ -231,6 +233,8 @@ Public Class frmReadBadge
                         ReadBadgeResult = ReadBadgeStatus.EmployeeLogInFailed
                         txtBadgeNumber.Text = ""
                         MsgBox("Can't find employee information.  Please try again.", MsgBoxStyle.OkOnly, "Unknown Employee Number")
+                        txtBadgeNumber.Focus()
+                        Exit Sub
                     ElseIf RequestType = "LOCK" Then
                         ' In LOCK mode only an administrator badge closes the dialog; any other
                         ' badge leaves it open for another scan.
@@ -247,6 +251,12 @@ Public Class frmReadBadge
 
                         ReadBadgeResult = ReadBadgeStatus.EmployeeLoggedIn
                     End If
+                Else
+                    MsgBox("There was an error reaching the database.", MsgBoxStyle.OkOnly, "Database Error")
+                    ReadBadgeResult = ReadBadgeStatus.EmployeeLogInFailed
+                    txtBadgeNumber.Text = ""
+                    txtBadgeNumber.Focus()
+                    Exit Sub
                 End If
             End If
             ' Every path that reaches here closes the dialog; failures exit early and keep it open
