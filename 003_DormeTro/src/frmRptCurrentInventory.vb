@@ -80,50 +80,51 @@ Public Class frmRptCurrentInventory
 
             ' A new report on each click keeps label and binding changes from one run out of the
             ' next.
-            Dim rptCurrent As New rptCurrentInventory
-            Dim strSelBaseLoc As String = ""
-            Dim strSelDeviceType As String = ""
-            Dim iConsumable As Integer = -1
+            Using rptCurrent As New rptCurrentInventory
+                Dim strSelBaseLoc As String = ""
+                Dim strSelDeviceType As String = ""
+                Dim iConsumable As Integer = -1
 
-            rptCurrent.XrLabel18.Text = "Current Inventory Report"
-
-
-            'determine the parameters selected from the combo boxes
-            If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
-            Else
-                ' An empty string leaves location unfiltered. A zone actually named "All
-                ' Locations" would also be treated as unfiltered.
-                strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
-            End If
-
-            If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
-            Else
-                strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
-            End If
-
-            ' Items are matched by exact text, so these strings must stay identical to the ones
-            ' added in Load. Not Returned gives 1, Returned gives 0, and anything else gives -1.
-            If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
-
-                iConsumable = 1
-
-            ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
-
-                iConsumable = 0
-
-            Else
-
-                iConsumable = -1
-
-            End If
+                rptCurrent.XrLabel18.Text = "Current Inventory Report"
 
 
-            rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
-            ' The fourth argument is the only query difference between the three reports: empty
-            ' here, "O" for checked out and "I" for checked in.
-            rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "", iConsumable)
+                'determine the parameters selected from the combo boxes
+                If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
+                Else
+                    ' An empty string leaves location unfiltered. A zone actually named "All
+                    ' Locations" would also be treated as unfiltered.
+                    strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
+                End If
 
-            rptCurrent.ShowPreviewDialog()
+                If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
+                Else
+                    strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
+                End If
+
+                ' Items are matched by exact text, so these strings must stay identical to the ones
+                ' added in Load. Not Returned gives 1, Returned gives 0, and anything else gives -1.
+                If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
+
+                    iConsumable = 1
+
+                ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
+
+                    iConsumable = 0
+
+                Else
+
+                    iConsumable = -1
+
+                End If
+
+
+                rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                ' The fourth argument is the only query difference between the three reports: empty
+                ' here, "O" for checked out and "I" for checked in.
+                rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "", iConsumable)
+
+                rptCurrent.ShowPreviewDialog()
+            End Using
 
         Catch ex As Exception
 
