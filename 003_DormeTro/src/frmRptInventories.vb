@@ -24,6 +24,7 @@ Public Class frmRptInventories
 
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.Error, "Error in frmRptActivityByEmployee_Load:  " & ex.Message)
+            MessageBox.Show("Unable to load the inventory list: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
     End Sub
 
@@ -40,6 +41,7 @@ Public Class frmRptInventories
             rpt.ShowPreviewDialog()
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.Error, "Error in btnCreateReport_Click:  " & ex.Message)
+            MessageBox.Show("Unable to create the report: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         End Try
 
     End Sub
