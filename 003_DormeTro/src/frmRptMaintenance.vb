@@ -40,7 +40,7 @@ Public Class frmRptMaintenance
 
             'Set the report date.
             Dim dtpReportDate As Date
-            dtpReportDate = CDate(dtpEndDate.Value)
+            dtpReportDate = CDate(dtpEndDate.Value).Date
             dtpReportDate = dtpReportDate.AddDays(1)
 
             Dim Zone As String = ""
@@ -71,9 +71,9 @@ Public Class frmRptMaintenance
                 End If
             End If
 
-            ' An empty Zone, DeviceType or Checked is passed for each "All" choice. The picker
-            ' values go in unchanged, with their time of day.
-            myReport.TaTool_ToolStat1.FillByMaintDueDate(myReport.DsReports1.tblTool_ToolStat, Zone, DeviceType, Checked, Me.dtpStartDate.Value, Me.dtpEndDate.Value)
+            ' An empty Zone, DeviceType or Checked is passed for each "All" choice. The range
+            ' runs from midnight of the start day to midnight after the end day.
+            myReport.TaTool_ToolStat1.FillByMaintDueDate(myReport.DsReports1.tblTool_ToolStat, Zone, DeviceType, Checked, Me.dtpStartDate.Value.Date, dtpReportDate)
 
             ' When there are no rows, a message is shown instead of an empty preview.
             If myReport.DsReports1.tblTool_ToolStat.Rows.Count > 0 Then
