@@ -384,7 +384,7 @@ Partial Public Class frmSetup
                     myConnection.Open()
                     myConnection.Close()
                 End Using
-                mTestedSQLConnectionString = DBConnString
+                mTestedSQLConnectionString = SqlConnectionString
 
                 BigMessageBox.Show("Database Connected Successfully!", "Connection Test", MessageBoxButtons.OK, MessageBoxIcon.Information, MessageBoxDefaultButton.Button1)
 
