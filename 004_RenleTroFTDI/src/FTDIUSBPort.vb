@@ -249,8 +249,13 @@ Public Class FTDIUSBPort
             ' not wait up to two seconds for the timeout. It may also interrupt a DataReceived
             ' handler that is running.
             mPollThread.Abort()
+            mPollThread.Join()
         End If
         FTDI.Close(mftHandle)
+        If mRxCharsReceivedEvent IsNot Nothing Then
+            mRxCharsReceivedEvent.Close()
+            mRxCharsReceivedEvent = Nothing
+        End If
         mftHandle = IntPtr.Zero
     End Sub
 
@@ -376,7 +381,9 @@ Public Class FTDIUSBPort
 
                                 If mFTDIStatus = FTDI.StatusCode.OK Then
                                     ' Copy to the provided array
-                                    Array.Copy(RxBuf, 0, buffer, offset, BytesToRead)
+                                    Array.Copy(RxBuf, 0, buffer, offset, BytesRead)
+                                Else
+                                    BytesRead = 0
                                 End If
                             End If
                         End If
@@ -385,7 +392,7 @@ Public Class FTDIUSBPort
             End If
         End If
 
-        Return BytesToRead
+        Return BytesRead
     End Function
 #End Region
 
