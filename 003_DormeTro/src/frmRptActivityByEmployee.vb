@@ -34,26 +34,27 @@ Public Class frmRptActivityByEmployee
 
     Private Sub btnCreateReport_Click(sender As Object, e As EventArgs) Handles btnCreateReport.Click
         Try
-            Dim aReport As New rptDeviceActivityHistory
-            ' One day is added so the chosen end date is included in full.
-            Dim endDate As Date = dtpEndDate.Value.AddDays(1)
-            ' "-1" is the query's value for all employees.
-            Dim strEmployeeID As String = "-1"
+            Using aReport As New rptDeviceActivityHistory
+                ' One day is added so the chosen end date is included in full.
+                Dim endDate As Date = dtpEndDate.Value.AddDays(1)
+                ' "-1" is the query's value for all employees.
+                Dim strEmployeeID As String = "-1"
 
-            aReport.XrLabel1.Text = "Activity By Employee"
-            aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                aReport.XrLabel1.Text = "Activity By Employee"
+                aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
 
-            If cboEmployee.SelectedIndex > 0 Then
-                strEmployeeID = Employees(cboEmployee.SelectedIndex - 1).EmployeeId
-            End If
+                If cboEmployee.SelectedIndex > 0 Then
+                    strEmployeeID = Employees(cboEmployee.SelectedIndex - 1).EmployeeId
+                End If
 
-            aReport.taActivityHistory.FillByEmployeeIDOut(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strEmployeeID)
+                aReport.taActivityHistory.FillByEmployeeIDOut(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strEmployeeID)
 
-            If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
-                aReport.ShowPreviewDialog()
-            Else
-                MsgBox("There is no data to report.", , "Reports")
-            End If
+                If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
+                    aReport.ShowPreviewDialog()
+                Else
+                    MsgBox("There is no data to report.", , "Reports")
+                End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)

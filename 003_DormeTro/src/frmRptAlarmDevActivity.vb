@@ -39,31 +39,32 @@ Public Class frmRptAlarmDevActivity
 
     Private Sub btnCreateReport_Click(sender As Object, e As EventArgs) Handles btnCreateReport.Click
         Try
-            Dim aReport As New rptDeviceActivityHistory
-            ' One day is added so the chosen end date is included in full.
-            Dim endDate As Date = dtpEndDate.Value.AddDays(1)
-            Dim strZone As String = ""
-            Dim strDeviceType As String = ""
+            Using aReport As New rptDeviceActivityHistory
+                ' One day is added so the chosen end date is included in full.
+                Dim endDate As Date = dtpEndDate.Value.AddDays(1)
+                Dim strZone As String = ""
+                Dim strDeviceType As String = ""
 
-            aReport.XrLabel1.Text = "Alarm Report"
-            aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                aReport.XrLabel1.Text = "Alarm Report"
+                aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
 
-            If cboBaseLocation.SelectedIndex <> 0 Then
-                strZone = cboBaseLocation.SelectedItem.ToString
-            End If
+                If cboBaseLocation.SelectedIndex <> 0 Then
+                    strZone = cboBaseLocation.SelectedItem.ToString
+                End If
 
-            If cboDeviceType.SelectedIndex <> 0 Then
-                strDeviceType = cboDeviceType.SelectedItem.ToString
-            End If
+                If cboDeviceType.SelectedIndex <> 0 Then
+                    strDeviceType = cboDeviceType.SelectedItem.ToString
+                End If
 
-            ' Alarms are the policy exceptions ("E"), newest first for each station.
-            aReport.taActivityHistory.FillByAlarmError(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, "E")
+                ' Alarms are the policy exceptions ("E"), newest first for each station.
+                aReport.taActivityHistory.FillByAlarmError(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, "E")
 
-            If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
-                aReport.ShowPreviewDialog()
-            Else
-                MsgBox("There is no data to report.", , "Reports")
-            End If
+                If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
+                    aReport.ShowPreviewDialog()
+                Else
+                    MsgBox("There is no data to report.", , "Reports")
+                End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)

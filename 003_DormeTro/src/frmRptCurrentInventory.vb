@@ -140,49 +140,50 @@ Public Class frmRptCurrentInventory
 
         Try
 
-            Dim rptCurrent As New rptCurrentInventory
-            Dim strSelBaseLoc As String = ""
-            Dim strSelDeviceType As String = ""
-            Dim iConsumable As Integer = -1
+            Using rptCurrent As New rptCurrentInventory
+                Dim strSelBaseLoc As String = ""
+                Dim strSelDeviceType As String = ""
+                Dim iConsumable As Integer = -1
 
-            rptCurrent.XrLabel18.Text = "Checked Out Device Report"
-            rptCurrent.XrLabel13.Text = "Check Out Date"
-            rptCurrent.XrLabel14.Text = "Checked Out By"
+                rptCurrent.XrLabel18.Text = "Checked Out Device Report"
+                rptCurrent.XrLabel13.Text = "Check Out Date"
+                rptCurrent.XrLabel14.Text = "Checked Out By"
 
-            ' Only the checked-out report rebinds these two columns to the time stamp and name and
-            ' renames their headers. The other reports keep the layout's own bindings.
-            rptCurrent.XrLabel5.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.TimeStamp")
-            rptCurrent.XrLabel6.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.Name")
-            rptCurrent.XrLabel6.DataBindings("Text").FormatString = ""
+                ' Only the checked-out report rebinds these two columns to the time stamp and name and
+                ' renames their headers. The other reports keep the layout's own bindings.
+                rptCurrent.XrLabel5.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.TimeStamp")
+                rptCurrent.XrLabel6.DataBindings("Text").Assign(rptCurrent.dsReports1, "tblTool_ToolStat.Name")
+                rptCurrent.XrLabel6.DataBindings("Text").FormatString = ""
 
-            If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
-            Else
-                strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
-            End If
+                If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
+                Else
+                    strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
+                End If
 
-            If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
-            Else
-                strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
-            End If
+                If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
+                Else
+                    strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
+                End If
 
-            If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
+                If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
 
-                iConsumable = 1
+                    iConsumable = 1
 
-            ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
+                ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
 
-                iConsumable = 0
+                    iConsumable = 0
 
-            Else
+                Else
 
-                iConsumable = -1
+                    iConsumable = -1
 
-            End If
+                End If
 
-            rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
-            rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "O", iConsumable)
+                rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "O", iConsumable)
 
-            rptCurrent.ShowPreviewDialog()
+                rptCurrent.ShowPreviewDialog()
+            End Using
 
         Catch ex As Exception
 
@@ -196,41 +197,42 @@ Public Class frmRptCurrentInventory
 
         Try
 
-            Dim rptCurrent As New rptCurrentInventory
-            Dim strSelBaseLoc As String = ""
-            Dim strSelDeviceType As String = ""
-            Dim iConsumable As Integer = -1
+            Using rptCurrent As New rptCurrentInventory
+                Dim strSelBaseLoc As String = ""
+                Dim strSelDeviceType As String = ""
+                Dim iConsumable As Integer = -1
 
-            rptCurrent.XrLabel18.Text = "Checked In Device Report"
+                rptCurrent.XrLabel18.Text = "Checked In Device Report"
 
-            If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
-            Else
-                strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
-            End If
+                If Me.cboBaseLocation.SelectedItem.ToString = "All Locations" Then
+                Else
+                    strSelBaseLoc = Me.cboBaseLocation.SelectedItem.ToString
+                End If
 
-            If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
-            Else
-                strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
-            End If
+                If Me.cboDeviceType.SelectedItem.ToString = "All Device Types" Then
+                Else
+                    strSelDeviceType = Me.cboDeviceType.SelectedItem.ToString
+                End If
 
-            If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
+                If Me.cboConsumable.SelectedItem.ToString = "Not Returned" Then
 
-                iConsumable = 1
+                    iConsumable = 1
 
-            ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
+                ElseIf Me.cboConsumable.SelectedItem.ToString = "Returned" Then
 
-                iConsumable = 0
+                    iConsumable = 0
 
-            Else
+                Else
 
-                iConsumable = -1
+                    iConsumable = -1
 
-            End If
+                End If
 
-            rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
-            rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "I", iConsumable)
+                rptCurrent.taTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                rptCurrent.taTool_ToolStat1.FillByBaseTypeStatConsume(rptCurrent.dsReports1.tblTool_ToolStat, strSelBaseLoc, strSelDeviceType, "I", iConsumable)
 
-            rptCurrent.ShowPreviewDialog()
+                rptCurrent.ShowPreviewDialog()
+            End Using
 
         Catch ex As Exception
 

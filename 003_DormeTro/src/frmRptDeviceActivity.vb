@@ -41,42 +41,43 @@ Public Class frmRptDeviceActivity
 
     Private Sub btnCreateReport_Click(sender As Object, e As EventArgs) Handles btnCreateReport.Click
         Try
-            Dim aReport As New rptDeviceActivityHistory
-            ' One day is added so the chosen end date is included in full. For example, an end
-            ' date of 5 March at 14:30 becomes a bound of 6 March at 00:00.
-            Dim endDate As Date = dtpEndDate.Value.AddDays(1)
-            Dim strZone As String = ""
-            Dim strDeviceType As String = ""
-            Dim strDeviceIsException As String = ""
+            Using aReport As New rptDeviceActivityHistory
+                ' One day is added so the chosen end date is included in full. For example, an end
+                ' date of 5 March at 14:30 becomes a bound of 6 March at 00:00.
+                Dim endDate As Date = dtpEndDate.Value.AddDays(1)
+                Dim strZone As String = ""
+                Dim strDeviceType As String = ""
+                Dim strDeviceIsException As String = ""
 
-            ' The connection string must be set before either Fill call runs.
-            aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                ' The connection string must be set before either Fill call runs.
+                aReport.taActivityHistory.Connection.ConnectionString = App.Configuration.SQLConnectionString
 
-            ' At index 0 the zone stays an empty string, so the "All Locations" text is never
-            ' passed to the query.
-            If cboBaseLocation.SelectedIndex <> 0 Then
-                strZone = cboBaseLocation.SelectedItem.ToString
-            End If
+                ' At index 0 the zone stays an empty string, so the "All Locations" text is never
+                ' passed to the query.
+                If cboBaseLocation.SelectedIndex <> 0 Then
+                    strZone = cboBaseLocation.SelectedItem.ToString
+                End If
 
-            If cboDeviceType.SelectedIndex <> 0 Then
-                strDeviceType = cboDeviceType.SelectedItem.ToString
-            End If
+                If cboDeviceType.SelectedIndex <> 0 Then
+                    strDeviceType = cboDeviceType.SelectedItem.ToString
+                End If
 
-            'Only return exception activity when the exception report is checked
-            If chkExceptionActivity.Checked = True Then
-                strDeviceIsException = "E"
-                ' The round trip through ToShortDateString and CDate drops the time of day, so
-                ' both bounds fall at midnight.
-                aReport.taActivityHistory.FillByExceptionHistory(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, strDeviceIsException)
-            Else
-                aReport.taActivityHistory.FillByActivityHistory(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, strDeviceIsException)
-            End If
+                'Only return exception activity when the exception report is checked
+                If chkExceptionActivity.Checked = True Then
+                    strDeviceIsException = "E"
+                    ' The round trip through ToShortDateString and CDate drops the time of day, so
+                    ' both bounds fall at midnight.
+                    aReport.taActivityHistory.FillByExceptionHistory(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, strDeviceIsException)
+                Else
+                    aReport.taActivityHistory.FillByActivityHistory(aReport.TelvaNorDataSet1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDate.ToShortDateString), strZone, strDeviceType, strDeviceIsException)
+                End If
 
-            If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
-                aReport.ShowPreviewDialog()
-            Else
-                MsgBox("There is no data to report.", , "Reports")
-            End If
+                If aReport.TelvaNorDataSet1.tblActivityHistory.Rows.Count > 0 Then
+                    aReport.ShowPreviewDialog()
+                Else
+                    MsgBox("There is no data to report.", , "Reports")
+                End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -30,15 +30,16 @@ Public Class frmRptInventories
 
     Private Sub btnCreateReport_Click(sender As Object, e As EventArgs) Handles btnCreateReport.Click
         Try
-            Dim rpt As New rptInventory_With_Location
+            Using rpt As New rptInventory_With_Location
 
-            rpt.TaInventory1.Connection.ConnectionString = App.Configuration.SQLConnectionString
-            ' SelectedValue holds the InventoryID because ValueMember is set at load.
-            Dim invId As String = CStr(cboInventories.SelectedValue)
+                rpt.TaInventory1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                ' SelectedValue holds the InventoryID because ValueMember is set at load.
+                Dim invId As String = CStr(cboInventories.SelectedValue)
 
-            rpt.TaInventory1.FillByInventoryID(rpt.DsReports1.tblInventory, invId)
+                rpt.TaInventory1.FillByInventoryID(rpt.DsReports1.tblInventory, invId)
 
-            rpt.ShowPreviewDialog()
+                rpt.ShowPreviewDialog()
+            End Using
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.Error, "Error in btnCreateReport_Click:  " & ex.Message)
             MessageBox.Show("Unable to create the report: " & ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)

@@ -36,52 +36,53 @@ Public Class frmRptMaintenance
     Private Sub btnCreateReport_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnCreateReport.Click
         Try
             'Call the pre-defined maintenance report with the values selected by the user.
-            Dim myReport As New rptMaintenance
+            Using myReport As New rptMaintenance
 
-            'Set the report date.
-            Dim dtpReportDate As Date
-            dtpReportDate = CDate(dtpEndDate.Value).Date
-            dtpReportDate = dtpReportDate.AddDays(1)
+                'Set the report date.
+                Dim dtpReportDate As Date
+                dtpReportDate = CDate(dtpEndDate.Value).Date
+                dtpReportDate = dtpReportDate.AddDays(1)
 
-            Dim Zone As String = ""
-            Dim DeviceType As String = ""
-            Dim Checked As String = ""
+                Dim Zone As String = ""
+                Dim DeviceType As String = ""
+                Dim Checked As String = ""
 
-            ' The connection string is set before the fill so the table adapter queries the
-            ' configured database.
-            myReport.TaTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                ' The connection string is set before the fill so the table adapter queries the
+                ' configured database.
+                myReport.TaTool_ToolStat1.Connection.ConnectionString = App.Configuration.SQLConnectionString
 
-            If Me.cboBaseLocation.SelectedIndex <> 0 Then
-                Zone = Me.cboBaseLocation.SelectedItem.ToString
-            End If
-
-            If Me.cboDeviceType.SelectedIndex <> 0 Then
-                DeviceType = Me.cboDeviceType.SelectedItem.ToString
-            End If
-
-            If Me.cboToolStatus.SelectedIndex <> 0 Then
-                ' These strings must match the item text in the designer exactly. Any other text
-                ' leaves Checked empty, the same as "All".
-                If Me.cboToolStatus.SelectedItem.ToString = "Checked In" Then
-                    Checked = "I"
-                ElseIf Me.cboToolStatus.SelectedItem.ToString = "Checked Out" Then
-                    Checked = "O"
-                Else
-                    Checked = ""
+                If Me.cboBaseLocation.SelectedIndex <> 0 Then
+                    Zone = Me.cboBaseLocation.SelectedItem.ToString
                 End If
-            End If
 
-            ' An empty Zone, DeviceType or Checked is passed for each "All" choice. The range
-            ' runs from midnight of the start day to midnight after the end day.
-            myReport.TaTool_ToolStat1.FillByMaintDueDate(myReport.DsReports1.tblTool_ToolStat, Zone, DeviceType, Checked, Me.dtpStartDate.Value.Date, dtpReportDate)
+                If Me.cboDeviceType.SelectedIndex <> 0 Then
+                    DeviceType = Me.cboDeviceType.SelectedItem.ToString
+                End If
 
-            ' When there are no rows, a message is shown instead of an empty preview.
-            If myReport.DsReports1.tblTool_ToolStat.Rows.Count > 0 Then
-                'Show the report
-                myReport.ShowPreviewDialog()
-            Else
-                MsgBox("There is no data to report.", MsgBoxStyle.OkOnly + MsgBoxStyle.ApplicationModal, "Reports")
-            End If
+                If Me.cboToolStatus.SelectedIndex <> 0 Then
+                    ' These strings must match the item text in the designer exactly. Any other text
+                    ' leaves Checked empty, the same as "All".
+                    If Me.cboToolStatus.SelectedItem.ToString = "Checked In" Then
+                        Checked = "I"
+                    ElseIf Me.cboToolStatus.SelectedItem.ToString = "Checked Out" Then
+                        Checked = "O"
+                    Else
+                        Checked = ""
+                    End If
+                End If
+
+                ' An empty Zone, DeviceType or Checked is passed for each "All" choice. The range
+                ' runs from midnight of the start day to midnight after the end day.
+                myReport.TaTool_ToolStat1.FillByMaintDueDate(myReport.DsReports1.tblTool_ToolStat, Zone, DeviceType, Checked, Me.dtpStartDate.Value.Date, dtpReportDate)
+
+                ' When there are no rows, a message is shown instead of an empty preview.
+                If myReport.DsReports1.tblTool_ToolStat.Rows.Count > 0 Then
+                    'Show the report
+                    myReport.ShowPreviewDialog()
+                Else
+                    MsgBox("There is no data to report.", MsgBoxStyle.OkOnly + MsgBoxStyle.ApplicationModal, "Reports")
+                End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)

@@ -36,30 +36,31 @@ Public Class frmRptRprMaintActivity
 
     Private Sub btnCreateReport_Click(sender As Object, e As EventArgs) Handles btnCreateReport.Click
         Try
-            Dim rpt As New rptRepairMaintenanceActivity
+            Using rpt As New rptRepairMaintenanceActivity
 
-            ' Adding one day makes midnight after the chosen end date the upper bound, e.g. end 5
-            ' March 14:30 gives 6 March 00:00.
-            Dim endDtPlus1 As Date = dtpEndDate.Value.AddDays(1)
-            Dim zoneStr As String = ""
-            Dim typeIDStr As String = ""
+                ' Adding one day makes midnight after the chosen end date the upper bound, e.g. end 5
+                ' March 14:30 gives 6 March 00:00.
+                Dim endDtPlus1 As Date = dtpEndDate.Value.AddDays(1)
+                Dim zoneStr As String = ""
+                Dim typeIDStr As String = ""
 
-            rpt.TblActivityHistoryTableAdapter.Connection.ConnectionString = App.Configuration.SQLConnectionString
+                rpt.TblActivityHistoryTableAdapter.Connection.ConnectionString = App.Configuration.SQLConnectionString
 
-            If cboBaseLocation.SelectedIndex <> 0 Then zoneStr = cboBaseLocation.SelectedItem.ToString
-            ' Sends the displayed device type text, not an ID.
-            If cboDeviceType.SelectedIndex <> 0 Then typeIDStr = cboDeviceType.SelectedItem.ToString
+                If cboBaseLocation.SelectedIndex <> 0 Then zoneStr = cboBaseLocation.SelectedItem.ToString
+                ' Sends the displayed device type text, not an ID.
+                If cboDeviceType.SelectedIndex <> 0 Then typeIDStr = cboDeviceType.SelectedItem.ToString
 
-            ' The ToShortDateString and CDate round trip drops the time of day, so the start
-            ' becomes midnight seven days back.
-            rpt.TblActivityHistoryTableAdapter.FillByRprMaintActvty(rpt.DsReports1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDtPlus1.ToShortDateString), zoneStr, typeIDStr)
+                ' The ToShortDateString and CDate round trip drops the time of day, so the start
+                ' becomes midnight seven days back.
+                rpt.TblActivityHistoryTableAdapter.FillByRprMaintActvty(rpt.DsReports1.tblActivityHistory, CDate(dtpStartDate.Value.ToShortDateString), CDate(endDtPlus1.ToShortDateString), zoneStr, typeIDStr)
 
-            ' An empty result shows a message instead of a blank preview.
-            If rpt.DsReports1.tblActivityHistory.Rows.Count > 0 Then
-                rpt.ShowPreviewDialog()
-            Else
-                MsgBox("There is no data to report.", , "Reports")
-            End If
+                ' An empty result shows a message instead of a blank preview.
+                If rpt.DsReports1.tblActivityHistory.Rows.Count > 0 Then
+                    rpt.ShowPreviewDialog()
+                Else
+                    MsgBox("There is no data to report.", , "Reports")
+                End If
+            End Using
 
         Catch ex As Exception
             MsgBox(ex.Message)
