@@ -320,11 +320,9 @@ Partial Public Class TorsaTiaCoreService
                 Dim strErr As String = ""
                 If OpenConnection(sqlConn, strErr) = True Then
                     Try
-                        ' Both bounds are inclusive. The DateTime settings are concatenated in
-                        ' their default string form, which includes the time and depends on the
-                        ' current culture.
-                        sql = "Select * from ActivityLog Where ActionCode = 'E' and TimeStamp >= '" & App.Configuration.ReportDateFrom & "' " & _
-                        "AND TimeStamp <= '" & App.Configuration.ReportDateTo & "'"
+                        ' Both bounds are inclusive and keep their time of day.
+                        sql = "Select * from ActivityLog Where ActionCode = 'E' and TimeStamp >= " & DateToInsertValue(App.Configuration.ReportDateFrom) & " " & _
+                        "AND TimeStamp <= " & DateToInsertValue(App.Configuration.ReportDateTo)
                         oDS = TorsaTiaCoreService.DA.ExecuteQuery(sql)
 
                         For Each drow As DataRow In oDS.Tables(0).Rows
@@ -413,7 +411,7 @@ Partial Public Class TorsaTiaCoreService
                         ' BeginDate is used as given, with quotes doubled, and the upper bound is
                         ' ReportDateTo. There is no Disposition filter, so rows of every
                         ' disposition are returned.
-                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND DateIn >= '" & If(BeginDate, "").Replace("'", "''") & "' AND DateIn <= '" & App.Configuration.ReportDateTo & "'"
+                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND DateIn >= '" & If(BeginDate, "").Replace("'", "''") & "' AND DateIn <= " & DateToInsertValue(App.Configuration.ReportDateTo)
                         oDS = TorsaTiaCoreService.DA.ExecuteQuery(sql)
 
                         For Each drow As DataRow In oDS.Tables(0).Rows
@@ -450,10 +448,9 @@ Partial Public Class TorsaTiaCoreService
                             Zone = Zone.Replace("'", "''")
                         End If
 
-                        ' ToShortDateString drops the time from ReportDateFrom, so the lower bound
-                        ' falls at midnight. ReportDateTo keeps its time, as in the other report
-                        ' queries. The date text follows the current culture.
-                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND Disposition = 1 AND DateIn >= '" & App.Configuration.ReportDateFrom.ToShortDateString & "' AND DateIn <= '" & App.Configuration.ReportDateTo & "' ORDER BY PCWO"
+                        ' The lower bound is ReportDateFrom at midnight. ReportDateTo keeps its
+                        ' time, as in the other report queries.
+                        sql = "Select * from ActivityLog Where Zone = '" & Zone & "' AND Disposition = 1 AND DateIn >= " & DateToInsertValue(App.Configuration.ReportDateFrom.Date) & " AND DateIn <= " & DateToInsertValue(App.Configuration.ReportDateTo) & " ORDER BY PCWO"
 
 
                         AppLogger.LogMsg(LogLevel.Debug, "GetFMEActivityAllWorkGroups SQL Query = " & sql)

@@ -84,7 +84,7 @@ Partial Public Class TorsaTiaCoreService
     End Function
 
     Public Shared Function DateToInsertValue(ByVal DateVal As DateTime, Optional ByVal DateFmt As String = "MM/dd/yyy HH:mm:ss") As String
-        Return Chr(39) & DateVal.ToString(DateFmt) & Chr(39)
+        Return Chr(39) & DateVal.ToString(DateFmt, System.Globalization.CultureInfo.InvariantCulture) & Chr(39)
     End Function
 
     Public Function InsertUserLogin(ByVal empRec As EmployeeRecord, ByVal ActionCode As String) As Boolean
@@ -94,8 +94,8 @@ Partial Public Class TorsaTiaCoreService
 
             SqlQuery = "Insert Into UserActivity (UserName, UserID, TimeStamp, ActionCode) Values ('" & _
                 Replace(empRec.FirstName & " " & empRec.LastName, "'", "''") & "', '" & _
-                Replace(empRec.EmployeeId, "'", "''") & "', '" & _
-                Now & "', '" & _
+                Replace(empRec.EmployeeId, "'", "''") & "', " & _
+                DateToInsertValue(Now) & ", '" & _
                 Replace(ActionCode, "'", "''") & "')"
 
             If DA.ExecuteNonQuery(SqlQuery) = 1 Then
@@ -227,7 +227,7 @@ Partial Public Class TorsaTiaCoreService
         End Function
 
         Public Function DateToInsertValue(ByVal DateVal As DateTime, Optional ByVal DateFmt As String = "MM/dd/yyy HH:mm:ss") As String
-            Return Chr(39) & DateVal.ToString(DateFmt) & Chr(39)
+            Return Chr(39) & DateVal.ToString(DateFmt, System.Globalization.CultureInfo.InvariantCulture) & Chr(39)
         End Function
 
     End Class

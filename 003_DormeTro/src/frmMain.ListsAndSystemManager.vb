@@ -102,9 +102,8 @@ Partial Public Class frmMain
                     LV.Items.Add(lvItem)
                 Next
             Else
-                ' The begin date is passed as a short date string, so its format follows the
-                ' current culture.
-                FMAR = TorsaTiaCoreService.ActivityRecord.GetActivityInZone(WorkGroup, CurrentZone, App.Configuration.BeginDate.ToShortDateString)
+                ' The begin date is passed as month/day/year text, whatever the current culture.
+                FMAR = TorsaTiaCoreService.ActivityRecord.GetActivityInZone(WorkGroup, CurrentZone, App.Configuration.BeginDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
                 ' Groups are cleared so that a single work group shows a flat list.
                 LV.Groups.Clear()
                 ' A Nothing result leaves the list empty instead of failing.
@@ -294,7 +293,7 @@ Partial Public Class frmMain
             If strPCWO = "All Checked Out Devices" Then
                 FMARSet = ActivityRecord.GetActivityAllWorkGroups(CurrentZone)
             Else
-                FMARSet = ActivityRecord.GetActivityInZone(strPCWO, CurrentZone, App.Configuration.BeginDate.ToShortDateString)
+                FMARSet = ActivityRecord.GetActivityInZone(strPCWO, CurrentZone, App.Configuration.BeginDate.ToString("MM/dd/yyyy", System.Globalization.CultureInfo.InvariantCulture))
             End If
 
             SetCheckInOutPanel()
