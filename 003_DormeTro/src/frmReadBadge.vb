@@ -156,8 +156,8 @@ Public Class frmReadBadge
                                 'continue
                             End If
                         Else
-                            ' "-1" marks a check-out with a reason but no work order; the check at
-                            ' 290 keeps the box from overwriting it.
+                            ' "-1" marks a check-out with a reason but no work order; the check
+                            ' below keeps the box from overwriting it.
                             mPCWO = "-1"
                             ReadBadgeResult = ReadBadgeStatus.PCWOReasonEntered
                             ' TheParent must be set before OK in PCWO mode; the name check keeps
