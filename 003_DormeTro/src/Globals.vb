@@ -170,4 +170,15 @@ Public Module Globals
         Return result
     End Function
 
+    ''' <summary>
+    ''' Disposes a scan sound's output device and its stream once playback stops. Disposing the
+    ''' stream also disposes the readers it was built on.
+    ''' </summary>
+    Public Sub ReleaseOnStop(ByVal device As NAudio.Wave.WaveOut, ByVal stream As NAudio.Wave.WaveStream)
+        AddHandler device.PlaybackStopped, Sub(s, e)
+                                               device.Dispose()
+                                               stream.Dispose()
+                                           End Sub
+    End Sub
+
 End Module

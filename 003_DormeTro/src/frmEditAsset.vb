@@ -768,11 +768,7 @@ Public Class frmEditAsset
                         ' The data is converted to PCM so the WAV file can be played by WaveOut.
                         Dim src As New NAudio.Wave.BlockAlignReductionStream(NAudio.Wave.WaveFormatConversionStream.CreatePcmStream(New NAudio.Wave.WaveFileReader(ms)))
                         .Init(src)
-                        AddHandler player.PlaybackStopped, Sub(s, a)
-                                                               player.Dispose()
-                                                               src.Dispose()
-                                                               ms.Dispose()
-                                                           End Sub
+                        ReleaseOnStop(player, src)
                         ' NAudio WaveOut volume runs from 0.0 to 1.0.
                         .Volume = App.Configuration.VolumeSlider
                         .Play()

@@ -223,11 +223,7 @@ Public Class frmInventory
                         Dim ms = New MemoryStream(data)
                         Dim soundStream = New BlockAlignReductionStream(WaveFormatConversionStream.CreatePcmStream(New WaveFileReader(ms)))
                         wo.Init(soundStream)
-                        AddHandler wo.PlaybackStopped, Sub(s, a)
-                                                           wo.Dispose()
-                                                           soundStream.Dispose()
-                                                           ms.Dispose()
-                                                       End Sub
+                        ReleaseOnStop(wo, soundStream)
                         wo.Volume = App.Configuration.VolumeSlider
                         wo.Play()
                         ' LastTagID is set before the lookup, so an unknown tag is not looked up

@@ -403,13 +403,6 @@ Partial Public Class frmMain
         audioFile = Nothing
     End Sub
 
-    Private Sub ReleaseOnStop(ByVal device As WaveOut, ByVal stream As WaveStream)
-        AddHandler device.PlaybackStopped, Sub(s, e)
-                                               device.Dispose()
-                                               stream.Dispose()
-                                           End Sub
-    End Sub
-
     Private Sub btnManualCkOut_Click(sender As Object, e As EventArgs) Handles btnManualCkOut.Click
         Try
             Dim tmp_DeviceID As String = ""
