@@ -1,7 +1,7 @@
 #!/usr/bin/env bash
 # The test command (README): builds every test project under tests/, starts what the tests need
-# (stubs/services.sh), and runs all the tests with NUnit's console runner under Mono and Xvfb. It ends
-# with a line "N passed, N failed" and exits non-zero when a test fails.
+# (stubs/services.sh), and runs all the tests, each fixture in a process of its own, with NUnit's console
+# runner under Mono and Xvfb. It ends with a line "N passed, N failed" and exits non-zero when a test fails.
 set -uo pipefail
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
@@ -22,19 +22,35 @@ mkdir -p "$(dirname "$shim")" && cc -shared -fPIC -O2 -o "$shim" tests/RenleTro.
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
 # Run where the program runs (start.sh): its output folder holds ItemScanned.wav, which the scan handlers read.
+# Each test fixture runs in a Mono process of its own, as the program runs once a process: runs that
+# started the program again and again in one process ended now and then in a native crash of Mono.
 root=$PWD
+results="$root/tests/results"
+rm -rf "$results" && mkdir -p "$results"
+status=0
+n=0
 cd tests/DormeTro.Tests/bin/Debug/net48
-xvfb-run -a -s "-screen 0 1280x1024x24" \
-    env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$root/tests/TestResult.xml" "${dlls[@]/#/$root/}"
-status=$?
+for dll in "${dlls[@]/#/$root/}"; do
+    mono "$runner" --inprocess --noheader "--explore=$results/cases.txt;format=cases" "$dll" >/dev/null || status=1
+    for fixture in $(sed 's/(.*//; s/\.[^.]*$//' "$results/cases.txt" | sort -u); do
+        n=$((n + 1))
+        xvfb-run -a -s "-screen 0 1280x1024x24" \
+            env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$results/$n.xml" --where "class == $fixture" "$dll" || status=1
+    done
+done
 cd "$root"
 
-python3 - <<'PY'
-import xml.etree.ElementTree as ET
-try:
-    run = ET.parse('tests/TestResult.xml').getroot()
-    print(f"{run.get('passed')} passed, {run.get('failed')} failed")
-except Exception as e:
-    print(f"0 passed, 1 failed  ({e})")
+FIXTURES=$n python3 - <<'PY'
+import os, xml.etree.ElementTree as ET
+passed = failed = 0
+for n in range(1, int(os.environ['FIXTURES']) + 1):
+    try:
+        run = ET.parse(f'tests/results/{n}.xml').getroot()
+        passed += int(run.get('passed'))
+        failed += int(run.get('failed'))
+    except Exception as e:
+        print(f"fixture run {n} left no result ({e})")
+        failed += 1
+print(f"{passed} passed, {failed} failed")
 PY
 exit $status
