@@ -22,8 +22,9 @@ mkdir -p "$(dirname "$shim")" && cc -shared -fPIC -O2 -o "$shim" tests/RenleTro.
 packages=$(dotnet nuget locals global-packages --list | sed 's/^global-packages: //')
 runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
 # Run where the program runs (start.sh): its output folder holds ItemScanned.wav, which the scan handlers read.
-# Each test fixture runs in a Mono process of its own, as the program runs once a process: runs that
-# started the program again and again in one process ended now and then in a native crash of Mono.
+# Each test fixture runs in a Mono process of its own. While the program starts, its splash paints on
+# a second UI thread (bwSplashy), and Mono's WinForms now and then crashes (SIGSEGV) or hangs on that:
+# a fixture whose process ends by a signal or by the time limit, not with its test results, runs once more.
 root=$PWD
 results="$root/tests/results"
 rm -rf "$results" && mkdir -p "$results"
@@ -34,8 +35,15 @@ for dll in "${dlls[@]/#/$root/}"; do
     mono "$runner" --inprocess --noheader "--explore=$results/cases.txt;format=cases" "$dll" >/dev/null || status=1
     for fixture in $(sed 's/(.*//; s/\.[^.]*$//' "$results/cases.txt" | sort -u); do
         n=$((n + 1))
-        xvfb-run -a -s "-screen 0 1280x1024x24" \
-            env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$results/$n.xml" --where "class == $fixture" "$dll" || status=1
+        for try in 1 2; do
+            xvfb-run -a -s "-screen 0 1280x1024x24" timeout -k 10 300 \
+                env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$results/$n.xml" --where "class == $fixture" "$dll"
+            rc=$?
+            [ $rc -lt 124 ] && break
+            echo "$fixture: Mono ended with status $rc, not with test results (try $try of 2)"
+            rm -f "$results/$n.xml"
+        done
+        [ $rc -eq 0 ] || status=1
     done
 done
 cd "$root"
