@@ -24,7 +24,8 @@ runner="$packages/nunit.consolerunner/3.22.0/tools/nunit3-console.exe"
 # Run where the program runs (start.sh): its output folder holds ItemScanned.wav, which the scan handlers read.
 # Each test fixture runs in a Mono process of its own. While the program starts, its splash paints on
 # a second UI thread (bwSplashy), and Mono's WinForms now and then crashes (SIGSEGV) or hangs on that:
-# a fixture whose process ends by a signal or by the time limit, not with its test results, runs once more.
+# a fixture whose process ends by a signal or by the time limit, not with its test results, runs
+# again, up to three times in all.
 root=$PWD
 results="$root/tests/results"
 rm -rf "$results" && mkdir -p "$results"
@@ -35,12 +36,12 @@ for dll in "${dlls[@]/#/$root/}"; do
     mono "$runner" --inprocess --noheader "--explore=$results/cases.txt;format=cases" "$dll" >/dev/null || status=1
     for fixture in $(sed 's/(.*//; s/\.[^.]*$//' "$results/cases.txt" | sort -u); do
         n=$((n + 1))
-        for try in 1 2; do
+        for try in 1 2 3; do
             xvfb-run -a -s "-screen 0 1280x1024x24" timeout -k 10 300 \
                 env LD_PRELOAD="$shim" mono "$runner" --inprocess --noheader --result="$results/$n.xml" --where "class == $fixture" "$dll"
             rc=$?
             [ $rc -lt 124 ] && break
-            echo "$fixture: Mono ended with status $rc, not with test results (try $try of 2)"
+            echo "$fixture: Mono ended with status $rc, not with test results (try $try of 3)"
             rm -f "$results/$n.xml"
         done
         [ $rc -eq 0 ] || status=1
