@@ -170,6 +170,52 @@ Public Class UtilityTests
         Assert.AreEqual(4, Q.Dequeue(0))
     End Sub
 
+    <Test>
+    Public Sub BlockingQueue_SizeOneSignalsOnlyWhatItCanDo()
+        Dim Q As New BlockingQueue(Of Integer)(1)
+        Q.Enqueue(1)
+        Assert.AreEqual(1, Q.Dequeue())
+        Assert.IsFalse(Q.WaitDequeue.WaitOne(0), "an empty queue signals dequeue")
+        Q.Enqueue(2)
+        Assert.IsFalse(Q.WaitEnqueue.WaitOne(0), "a full queue signals enqueue")
+    End Sub
+
+    ''' <summary>Exposes the lock, so a test can hold callers at it together.</summary>
+    Private Class HeldQueue
+        Inherits BlockingQueue(Of String)
+        Public Sub New()
+            MyBase.New(2)
+        End Sub
+        Public ReadOnly Property Root As Object
+            Get
+                Return mSyncRoot
+            End Get
+        End Property
+    End Class
+
+    ' Two callers that both found the last item, or the last free slot, before either took it.
+    <TestCase(True)>
+    <TestCase(False)>
+    Public Sub BlockingQueue_TwoCallersRacingForTheLastItemOrSlot_OnlyOneGetsIt(ByVal Dequeueing As Boolean)
+        Dim Q As New HeldQueue()
+        Q.Enqueue("a")
+        Dim Got As New System.Collections.Concurrent.ConcurrentBag(Of Boolean)
+        Dim Callers As New List(Of Thread)
+        SyncLock Q.Root
+            For i As Integer = 1 To 2
+                Callers.Add(New Thread(Sub() Got.Add(If(Dequeueing, Q.TryDequeue(Nothing), Q.TryEnqueue("b")))))
+                Callers(i - 1).Start()
+            Next
+            While Callers.Any(Function(C) C.ThreadState <> ThreadState.WaitSleepJoin)
+                Thread.Sleep(10)
+            End While
+        End SyncLock
+        Callers.ForEach(Sub(C) C.Join())
+
+        CollectionAssert.AreEquivalent({True, False}, Got)
+        Assert.AreEqual(If(Dequeueing, 0, 2), Q.Count)
+    End Sub
+
     Private Shared Sub RunLater(ByVal Action As Action)
         Dim T As New Thread(Sub()
                                 Thread.Sleep(200)

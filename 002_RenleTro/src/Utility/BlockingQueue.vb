@@ -132,12 +132,9 @@ Public Class BlockingQueue(Of T)
         ' The test is a loop because every waiting producer wakes on Set and another may take the
         ' free slot first. The timeout is passed ByRef and shrinks each round, so all rounds share
         ' one budget. A timeout of 0 on a full queue throws at once.
-        While mCount = mSize
+        While Not TryPutObject(Item)
             If Not WaitOnManualResetEvent(mWaitEnqueue, millisecondsTimeout) Then Throw New TimeoutException()
         End While
-
-        ' if more room, enqueue object
-        PutObject(Item)
     End Sub
 
     ''' <summary>
@@ -149,12 +146,7 @@ Public Class BlockingQueue(Of T)
     ''' otherwise false.</returns>
     Public Overridable Function TryEnqueue(ByVal Item As T) As Boolean
         ' Never waits; a full queue returns False immediately.
-        If mCount < mSize Then
-            PutObject(Item)
-            Return True
-        Else
-            Return False
-        End If
+        Return TryPutObject(Item)
     End Function
 
     ''' <summary>
@@ -167,12 +159,11 @@ Public Class BlockingQueue(Of T)
     ''' <returns>True if Item was successfully added to the queue; otherwise 
     ''' False.</returns>
     Public Overridable Function TryEnqueue(ByVal Item As T, ByVal millisecondsTimeout As Integer) As Boolean
-        While mCount >= mSize
+        While Not TryPutObject(Item)
             ' blocking enqueue
             If Not WaitOnManualResetEvent(mWaitEnqueue, millisecondsTimeout) Then Return False
         End While
 
-        PutObject(Item)
         Return True
     End Function
 
@@ -197,12 +188,13 @@ Public Class BlockingQueue(Of T)
     Public Function Dequeue(ByVal millisecondsTimeout As Integer) As T
         ' This is a loop for the same reason as in Enqueue: all consumers wake together, and only
         ' some find an item left.
-        While mCount = 0
+        Dim ret As T
+        While Not TryGetObject(ret)
             ' blocking dequeue
             If Not WaitOnManualResetEvent(mWaitDequeue, millisecondsTimeout) Then Throw New TimeoutException()
         End While
 
-        Return GetObject()
+        Return ret
     End Function
 
     ''' <summary>
@@ -216,8 +208,7 @@ Public Class BlockingQueue(Of T)
     ''' <returns>True if Item was successfully removed from the beginning of the 
     ''' queue; otherwise false.</returns>
     Public Function TryDequeue(ByRef Item As T) As Boolean
-        If mCount > 0 Then
-            Item = GetObject()
+        If TryGetObject(Item) Then
             Return True
         Else
             ' Nothing assigns the default of T, so a value type receives its zero value.
@@ -241,7 +232,7 @@ Public Class BlockingQueue(Of T)
     ''' <returns>True if Item was successfully removed from the the beginning 
     ''' of the queue; otherwise false.</returns>
     Public Function TryDequeue(ByRef Item As T, ByVal millisecondsTimeout As Integer) As Boolean
-        While mCount = 0
+        While Not TryGetObject(Item)
             ' blocking dequeue
             If Not WaitOnManualResetEvent(mWaitDequeue, millisecondsTimeout) Then
                 Item = Nothing
@@ -249,7 +240,6 @@ Public Class BlockingQueue(Of T)
             End If
         End While
 
-        Item = GetObject()
         Return True
     End Function
 
@@ -296,16 +286,18 @@ Public Class BlockingQueue(Of T)
     ''' Clears all data from the queue.
     ''' </summary>
     Public Sub Clear()
-        mCount = 0
-        mHead = 0
-        mTail = 0
-        ' Clearing every slot drops the references to the removed items.
-        For i As Integer = 0 To mBuffer.Length - 1
-            mBuffer(i) = Nothing
-        Next
-        ' As an empty queue: nothing to wait for on dequeue, room on enqueue.
-        mWaitDequeue.Reset()
-        mWaitEnqueue.Set()
+        SyncLock mSyncRoot
+            mCount = 0
+            mHead = 0
+            mTail = 0
+            ' Clearing every slot drops the references to the removed items.
+            For i As Integer = 0 To mBuffer.Length - 1
+                mBuffer(i) = Nothing
+            Next
+            ' As an empty queue: nothing to wait for on dequeue, room on enqueue.
+            mWaitDequeue.Reset()
+            mWaitEnqueue.Set()
+        End SyncLock
     End Sub
 
     ''' <summary>
@@ -328,7 +320,9 @@ Public Class BlockingQueue(Of T)
             If mCount = 1 Then
                 ' if there are 0 or more threads waiting on the dequeue event, wake one
                 mWaitDequeue.Set()
-            ElseIf mCount = mSize Then
+            End If
+            ' Not an ElseIf: with mSize 1 the first item also fills the buffer.
+            If mCount = mSize Then
                 ' if this addition completely filled the buffer, block the enqueue event
                 mWaitEnqueue.Reset()
             End If
@@ -362,7 +356,9 @@ Public Class BlockingQueue(Of T)
             If mCount = (mSize - 1) Then
                 ' if there are 0 or more threads waiting on the enqueue event, wake one
                 mWaitEnqueue.Set()
-            ElseIf mCount = 0 Then
+            End If
+            ' Not an ElseIf: with mSize 1 the last item is also the only one.
+            If mCount = 0 Then
                 ' if this removal removed the last object, block dequeue again
                 mWaitDequeue.Reset()
             End If
@@ -372,6 +368,30 @@ Public Class BlockingQueue(Of T)
         End SyncLock
 
         Return ret
+    End Function
+
+    ''' <summary>
+    ''' Tests for room and puts the item as one step under the lock, so two producers cannot both
+    ''' take the last free slot. Returns False, putting nothing, when the queue is full.
+    ''' </summary>
+    Private Function TryPutObject(ByVal Item As T) As Boolean
+        SyncLock mSyncRoot
+            If mCount >= mSize Then Return False
+            PutObject(Item)
+        End SyncLock
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Tests for an item and takes it as one step under the lock, so two consumers cannot both
+    ''' take the last item. Returns False, leaving Item unchanged, when the queue is empty.
+    ''' </summary>
+    Private Function TryGetObject(ByRef Item As T) As Boolean
+        SyncLock mSyncRoot
+            If mCount = 0 Then Return False
+            Item = GetObject()
+        End SyncLock
+        Return True
     End Function
 
     ''' <summary>
