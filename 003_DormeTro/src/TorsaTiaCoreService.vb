@@ -109,32 +109,39 @@ Partial Public Class TorsaTiaCoreService
 
         Try
 
-            ' Every row is deleted before the inserts, and nothing here wraps the steps in a
-            ' transaction. A failing insert leaves the table holding only the rows that succeeded.
+            ' Every row is deleted before the inserts, in one transaction on one connection. It is
+            ' committed only when every insert succeeded, so a failing insert keeps the old rows.
             ' An empty list empties the table and returns True.
-            sCmdText = "Delete from ToolDescriptionList"
+            Using cn As New SqlConnection(DA.ConnectionString)
+                cn.Open()
+                Using tx As SqlTransaction = cn.BeginTransaction()
+                    sCmdText = "Delete from ToolDescriptionList"
 
-            DA.ExecuteNonQuery(sCmdText)
+                    Call New SqlCommand(sCmdText, cn, tx).ExecuteNonQuery()
 
-            For Each TD In TDs
-                sCmdText = "Insert Into ToolDescriptionList (ToolDescription) Values (" & StringToInsertValue(TD, 150, False) & ")"
+                    For Each TD In TDs
+                        sCmdText = "Insert Into ToolDescriptionList (ToolDescription) Values (" & StringToInsertValue(TD, 150, False) & ")"
 
-                Try
-                    ' A row count other than 1 counts as a failure, the same as an exception. The
-                    ' loop keeps going so every description is attempted.
-                    If DA.ExecuteNonQuery(sCmdText) <> 1 Then
-                        NumErrors = NumErrors + 1
+                        Try
+                            ' A row count other than 1 counts as a failure, the same as an
+                            ' exception. The loop keeps going so every description is attempted.
+                            If New SqlCommand(sCmdText, cn, tx).ExecuteNonQuery() <> 1 Then
+                                NumErrors = NumErrors + 1
+                            End If
+                        Catch e2 As Exception
+                            NumErrors = NumErrors + 1
+                        End Try
+                    Next
+
+                    If NumErrors > 0 Then
+                        ' Leaving the Using uncommitted rolls the transaction back. The outer Catch
+                        ' also catches this exception, so it is logged and rethrown wrapped. The
+                        ' method returns True or throws; it never returns False.
+                        Throw New Exception("There were " & NumErrors.ToString & " errors adding Tool Descriptions")
                     End If
-                Catch e2 As Exception
-                    NumErrors = NumErrors + 1
-                End Try
-            Next
-
-            If NumErrors > 0 Then
-                ' The outer Catch also catches this exception, so it is logged and rethrown
-                ' wrapped. The method returns True or throws; it never returns False.
-                Throw New Exception("There were " & NumErrors.ToString & " errors adding Tool Descriptions")
-            End If
+                    tx.Commit()
+                End Using
+            End Using
 
         Catch ex As Exception
             AppLogger.LogMsgUncond(LogLevel.WARN, "Error in " & New StackFrame().GetMethod().Name & "().", SystemManager.getFullErrorMessage(ex))

@@ -134,6 +134,20 @@ Public Class ReferenceDataTests
         Return saved
     End Function
 
+    ' The stored tool description list: a list that cannot be stored whole (the same description
+    ' twice) keeps the stored one.
+    <Test>
+    Public Sub SaveToolDescriptions_AListWithADuplicate_KeepsTheStoredList()
+        Exec("INSERT INTO ToolDescriptionList (ToolDescription) VALUES (@p0)", "RD kept " & Tag)
+        Dim stored = Rows("SELECT ToolDescription FROM ToolDescriptionList ORDER BY ToolDescription")
+        Try
+            Assert.Throws(Of Exception)(Sub() Globals.CoreService.SaveToolDescriptions(New List(Of String) From {"RD new " & Tag, "RD new " & Tag}))
+            CollectionAssert.AreEqual(stored, Rows("SELECT ToolDescription FROM ToolDescriptionList ORDER BY ToolDescription"))
+        Finally
+            Exec("DELETE FROM ToolDescriptionList WHERE ToolDescription LIKE @p0", "RD % " & Tag)
+        End Try
+    End Sub
+
     <Test>
     Public Sub EditRemarks_AddsAndRemovesRemarks_AndTheMenuReloadsTheList()
         Use(Of frmEditRemarks)(Main.EditRemarksToolStripMenuItem,
