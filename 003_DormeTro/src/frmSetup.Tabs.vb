@@ -324,7 +324,9 @@ Partial Public Class frmSetup
                 EmployeeEdit.EmployeeId = InputBox(String.Format("Enter New Employee ID For {0} {1}", EmployeeEdit.FirstName, EmployeeEdit.LastName), "New ID", "0")
 
                 Dim existingEmp As New EmployeeRecord()
-                If EmployeeRecord.LookupEmployeeById(EmployeeEdit.EmployeeId, existingEmp, False) Then
+                If EmployeeEdit.EmployeeId = "" Then
+                    ' Cancel returns "", which is no new ID, so nothing is saved.
+                ElseIf EmployeeRecord.LookupEmployeeById(EmployeeEdit.EmployeeId, existingEmp, False) Then
                     MsgBox("An employee with the entered ID already exists!")
                 Else
                     EmployeeRecord.UpdateEmployeeByName(EmployeeEdit)

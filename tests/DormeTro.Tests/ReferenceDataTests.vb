@@ -325,7 +325,8 @@ Public Class ReferenceDataTests
                                    "Are you sure you want to remove employee Anna " & LastName & "?"}, Seen)
     End Sub
 
-    ' The Employees tab's refusals: save and save ID with nobody picked, and a new ID that another employee has.
+    ' The Employees tab's refusals: save and save ID with nobody picked, a new ID that another employee has,
+    ' and a cancelled ID prompt.
     <Test>
     Public Sub EmployeesTab_RefusesUnpickedSaves_AndAnIdInUse()
         Exec("INSERT INTO Employees (EmployeeId, LastName, FirstName, EmployeeSecurity, Active) VALUES (@p0, @p1, 'Bob', 0, 1)", EmpId, LastName)
@@ -335,9 +336,12 @@ Public Class ReferenceDataTests
         Answers.Enqueue("0")
         Employee(EmpId).Selected = True
         Setup.btnSaveID.PerformClick()
+        Employee(EmpId).Selected = True
+        Setup.btnSaveID.PerformClick()     ' the prompt cancelled
 
         CollectionAssert.AreEqual({"Please select an employee to edit before updating.", "Please select an employee to edit before updating their ID.",
-                                   "Enter New Employee ID For Bob " & LastName, "An employee with the entered ID already exists!"}, Seen)
+                                   "Enter New Employee ID For Bob " & LastName, "An employee with the entered ID already exists!",
+                                   "Enter New Employee ID For Bob " & LastName}, Seen)
         CollectionAssert.AreEqual({EmpId}, Rows("SELECT EmployeeId FROM Employees WHERE LastName = @p0", LastName))
         CollectionAssert.AreEqual({"Default"}, Rows("SELECT FirstName FROM Employees WHERE EmployeeId = '0'"))
     End Sub
