@@ -400,6 +400,10 @@ Partial Public Class frmMain
             'Get activity record from item selected
             If lvCheckInOut.SelectedItems.Count = 0 Then
                 MsgBox("A record must be selected to proceed.", MsgBoxStyle.OkOnly, "Check In Error")
+            ElseIf Globals.CurrentlyCheckingIn Is Nothing Then
+                ' The button can still show after a check-in has ended; the names below come from
+                ' the check-in badge.
+                MsgBox("Start a Check In with a badge before a manual check-in.", MsgBoxStyle.OkOnly, "Check In Error")
             Else
                 If lvCheckInOut.SelectedItems(0) Is Nothing Then
                     MsgBox("A record must be selected to proceed.", MsgBoxStyle.OkOnly, "Check In Error")
@@ -412,8 +416,6 @@ Partial Public Class frmMain
                 'use disposition of o.k.  Course of action does not apply for manual activity records
                 act_rec.Disposition = 0
                 act_rec.ActionCode = "I"c
-                ' Needs a check-in badge read first. If CurrentlyCheckingIn is Nothing this throws
-                ' and the catch returns silently.
                 act_rec.FirstName = Globals.CurrentlyCheckingIn.FirstName
                 act_rec.LastName = Globals.CurrentlyCheckingIn.LastName
                 lvCheckInOut.SelectedItems(0).Tag = act_rec

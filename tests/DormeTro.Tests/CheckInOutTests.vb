@@ -244,6 +244,17 @@ Public Class CheckInOutTests
 
         CollectionAssert.AreEqual({"I|0|" & Worker & "|" & Worker & "|" & Tag(T(4)) & "|"}, Activity(T(4)))
         StringAssert.StartsWith("I|" & Worker & "|", Status(T(4)))
+
+        ' The button still shows in the next check-out, where no check-in badge was read.
+        Tool(T(19))
+        Main.btnCheckOutTools1.PerformClick()
+        Replies.Enqueue(T(19))
+        Main.btnManualCkOut.PerformClick()
+        Row(T(19)).Selected = True
+        Assert.IsTrue(Main.btnManualCheckIn.Visible)
+        Main.btnManualCheckIn.PerformClick()
+        Assert.AreNotEqual(Color.LightGreen, Row(T(19)).BackColor)
+        Assert.AreEqual({"Enter the Device ID to Check Out:", "Start a Check In with a badge before a manual check-in."}, Seen)
     End Sub
 
     <Test>
