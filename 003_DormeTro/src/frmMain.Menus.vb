@@ -460,9 +460,6 @@ Partial Public Class frmMain
                 Else
                     MarkItemAs = New frmMarkItemAs
                 End If
-                ' The form shares this window's SystemManager. This is set only when the form is
-                ' first created.
-                MarkItemAs.SysMgr = Me.SysMgr
             Else
                 ' On reuse with no new tool, the form keeps whatever tool it showed last.
                 If ToolToChange IsNot Nothing Then
@@ -470,6 +467,9 @@ Partial Public Class frmMain
                     MarkItemAs.SetIncomingTool()
                 End If
             End If
+            ' The form shares this window's SystemManager, set on each show because Tag
+            ' Initialization replaces it.
+            MarkItemAs.SysMgr = Me.SysMgr
             With MarkItemAs
                 .Top = Me.Top
                 .Left = Me.Left

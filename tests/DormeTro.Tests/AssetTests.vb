@@ -333,6 +333,18 @@ Public Class AssetTests
     End Sub
 
     <Test>
+    Public Sub MarkItemAs_AfterTagInitialization_SharesTheMainWindowsNewReader()
+        MarkItemAs(Tid(2), Sub(m) Application.DoEvents())
+        EditAsset(Sub(f) Application.DoEvents())
+        Assert.IsTrue(WaitFor(Function() Main.tsslReaderStatus.Text = "(( Scanning ))"), "the main window's reader is back")
+        Dim used As SystemManager = Nothing
+        MarkItemAs(Tid(2), Sub(m) used = m.SysMgr)
+
+        CollectionAssert.IsEmpty(Seen)
+        Assert.AreSame(GetType(frmMain).GetProperty("SysMgr", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(Main), used)
+    End Sub
+
+    <Test>
     Public Sub MarkItemAs_UnknownTag_ThenCancel_OpensWithNothingSelected_AndEachSaveSaysSo()
         Dim status As String = ""
         MarkItemAs(Tid(9), Sub(m)
