@@ -957,8 +957,8 @@ Public Class frmEditAsset
 
                         ' A rename keeps the old record until three checks pass: the new ID is
                         ' unused, the old ID is not checked out, and the user confirms. Only then
-                        ' is the old record deleted. If the insert after that delete fails, the
-                        ' method returns with the old record already gone.
+                        ' is the new record inserted and the old one deleted, in that order, so a
+                        ' failed insert leaves the old record in place.
                         If TorsaTiaCoreService.ToolRecord.LookupToolById(txtToolID.Text, existingToolRec) Then
 
                             MsgBox("Tool ID cannot be changed to an ID that already exists in the database!")
@@ -969,19 +969,19 @@ Public Class frmEditAsset
                             MsgBox("Tool ID cannot be changed for a Tool currently checked out!")
                             Return
 
-                        ElseIf MsgBox("Changing the Tool ID will delete the old tool record before adding a record with the new Tool ID. Proceed?",
+                        ElseIf MsgBox("Changing the Tool ID will add a record with the new Tool ID and then delete the old tool record. Proceed?",
                                       MsgBoxStyle.YesNo, "Tool Record Warning") = MsgBoxResult.Yes Then
+
+                            ' Insert new tool record
+
+                            If Not TorsaTiaCoreService.ToolRecord.InsertTool(ToolRec) Then
+                                MsgBox("An Error Occured while Saving the Tool Record", MsgBoxStyle.Critical, Me.Text & " - ERROR")
+                                Return
+                            End If
 
                             ' Delete old tool record
 
                             If TorsaTiaCoreService.ToolRecord.DeleteToolByToolID(InitToolID) Then
-
-                                ' Insert new tool record
-
-                                If Not TorsaTiaCoreService.ToolRecord.InsertTool(ToolRec) Then
-                                    MsgBox("An Error Occured while Saving the Tool Record", MsgBoxStyle.Critical, Me.Text & " - ERROR")
-                                    Return
-                                End If
 
                                 If ToolRec.TagID.Trim <> "" Then
 
