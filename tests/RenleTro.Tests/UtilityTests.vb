@@ -206,7 +206,7 @@ Public Class UtilityTests
                 Callers.Add(New Thread(Sub() Got.Add(If(Dequeueing, Q.TryDequeue(Nothing), Q.TryEnqueue("b")))))
                 Callers(i - 1).Start()
             Next
-            While Callers.Any(Function(C) C.ThreadState <> ThreadState.WaitSleepJoin)
+            While Callers.Any(Function(C) C.IsAlive AndAlso C.ThreadState <> ThreadState.WaitSleepJoin)
                 Thread.Sleep(10)
             End While
         End SyncLock
